@@ -1,0 +1,4 @@
+Partial Public Class Frmmain
+    Inherits System.Windows.Forms.Form
+
+End Class
