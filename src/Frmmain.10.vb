@@ -303,13 +303,4 @@ errout:
         Buttons(True)
     End Sub
 
-    ''' <summary>
-    ''' Wraps the value in single quotes and turns each ' into '\'' so the shell reads it as one
-    ''' literal word; it's becomes 'it'\''s', and Nothing becomes ''.
-    ''' </summary>
-    Private Function QuoteShellArg(ByVal value As String) As String
-        If value Is Nothing Then value = ""
-        Return "'" & value.Replace("'", "'\''") & "'"
-    End Function
-
 End Class

@@ -209,10 +209,6 @@ Partial Public Class Frmmain
         Return (False)
     End Function
 
-    Private Shared Function ShellQuote(ByVal S_arg As String) As String
-        Return "'" & S_arg.Replace("'", "'\''") & "'"
-    End Function
-
     Public Sub SelPlugin()
         Dim S_data As String
         Dim I_i As Integer

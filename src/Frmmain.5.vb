@@ -1,14 +1,6 @@
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Wraps a value in single quotes for the remote shell and turns each embedded quote into '\''.
-    ''' For example, it's becomes 'it'\''s'.
-    ''' </summary>
-    Private Shared Function ShellQuote(ByVal value As String) As String
-        Return "'" & Replace(value, "'", "'\''") & "'"
-    End Function
-
 #Region "Select Skins"
     Public Sub SelSkin(ByVal image As String)
         Dim Ausgabe() As String

@@ -1,0 +1,4 @@
+Public Class FrmFlash
+    Inherits System.Windows.Forms.Form
+    ' Filled by the issue "The tool windows".
+End Class

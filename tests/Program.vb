@@ -1,0 +1,115 @@
+' The test program: it starts the real main window (the default instance), clicks its buttons and
+' menu items with PerformClick, answers the modal windows from a timer and checks what changed.
+Module Program
+    Private passed As Integer
+    Private failed As Integer
+    ' What the next modal windows get, in the order they open.
+    Private Answers As New Queue(Of Action(Of Form))
+    Private Handled As New HashSet(Of Form)
+    ' The texts of the message boxes shown so far.
+    Public Seen As New List(Of String)
+
+    Public ReadOnly Property Window As Frmmain
+        Get
+            Return UFSxxx_MultiPart_installer.My.MyProject.Forms.Frmmain
+        End Get
+    End Property
+
+    <STAThread()>
+    Sub Main(ByVal args() As String)
+        File.Delete(Path.Combine(Application.StartupPath, "settings.xml"))
+        Dim ticker As New Timer With {.Interval = 100}
+        AddHandler ticker.Tick, AddressOf Answer_dialogs
+        ticker.Start()
+        For Each t As Type In GetType(Program).Assembly.GetTypes().OrderBy(Function(x) x.Name)
+            For Each m In t.GetMethods().Where(Function(x) x.Name.StartsWith("Test_")).OrderBy(Function(x) x.Name)
+                If args.Length > 0 AndAlso Not m.Name.Contains(args(0)) Then Continue For
+                Run(m)
+            Next
+        Next
+        Console.WriteLine(passed & " passed, " & failed & " failed")
+        Environment.Exit(If(failed = 0, 0, 1))
+    End Sub
+
+    Private Sub Run(ByVal m As Reflection.MethodInfo)
+        Answers.Clear()
+        Seen.Clear()
+        Try
+            m.Invoke(Nothing, Nothing)
+            If Answers.Count > 0 Then Throw New Exception(Answers.Count & " expected dialog(s) did not open")
+            passed += 1
+            Console.WriteLine("ok   " & m.Name)
+        Catch ex As Exception
+            Dim inner As Exception = If(ex.InnerException, ex)
+            failed += 1
+            Console.WriteLine("FAIL " & m.Name & ": " & inner.Message)
+        End Try
+    End Sub
+
+    Public Sub Check(ByVal ok As Boolean, ByVal what As String)
+        If Not ok Then Throw New Exception(what)
+    End Sub
+
+    ' Queues answers for the next modal windows: a DialogResult for a message box, a path for a
+    ' file dialog, or an action for a form of the program.
+    Public Sub Answer(ByVal ParamArray what() As Object)
+        For Each w As Object In what
+            If TypeOf w Is DialogResult Then
+                Dim r As DialogResult = w
+                Answers.Enqueue(Sub(f) f.DialogResult = r)
+            ElseIf TypeOf w Is String Then
+                Dim p As String = w
+                Answers.Enqueue(Sub(f) File_dialog(f, p))
+            Else
+                Answers.Enqueue(w)
+            End If
+        Next
+    End Sub
+
+    Private Sub File_dialog(ByVal f As Form, ByVal p As String)
+        Dim all As New List(Of Control)
+        Dim todo As New Stack(Of Control)(f.Controls.Cast(Of Control))
+        While todo.Count > 0
+            Dim c As Control = todo.Pop()
+            all.Add(c)
+            For Each x As Control In c.Controls
+                todo.Push(x)
+            Next
+        End While
+        If p = "" Then
+            f.DialogResult = DialogResult.Cancel
+            Return
+        End If
+        all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = p
+        all.OfType(Of Button).First(Function(b) b.Text.Contains("Open") Or b.Text.Contains("Save")).PerformClick()
+    End Sub
+
+    Private Sub Answer_dialogs(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If f Is Window OrElse TypeOf f Is FrmWait OrElse Not f.Visible OrElse Not f.Modal Then
+                Handled.Remove(f)
+                Continue For
+            End If
+            If Handled.Contains(f) Then Continue For
+            Handled.Add(f)
+            Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If text IsNot Nothing Then Seen.Add(CStr(text.GetValue(f)))
+            If Answers.Count = 0 Then
+                Seen.Add("unexpected: " & f.Text)
+                Console.WriteLine("     unexpected window " & f.Text & " " & If(Seen.Count > 1, Seen(Seen.Count - 2), ""))
+                f.DialogResult = DialogResult.Cancel
+            Else
+                Answers.Dequeue()(f)
+            End If
+        Next
+    End Sub
+
+    ' Pumps events for a while, for work that goes on after a click returns.
+    Public Sub Pump(ByVal seconds As Double)
+        Dim t_end As Date = Now.AddSeconds(seconds)
+        While Now < t_end
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+End Module
