@@ -45,6 +45,7 @@ Partial Public Class Frmmain
         B_Telnet_Login = False
         B_end = True
         client.Close()
+        S_recv = ""
         CmdConnect.Text = Lang(16)
         ToolStripStatusLabel5.Text = ""
         Buttons(True)
@@ -52,7 +53,7 @@ Partial Public Class Frmmain
 
     ''' <summary>
     ''' Runs on ThreadTrace: reads the socket until it closes and hands each piece of text to the
-    ''' window through DelegateTelnet; Nothing at the end tells it the line dropped.
+    ''' window through DelegateTelnet; Nothing at the end tells it that this line dropped.
     ''' </summary>
     Private Sub receive(ByVal state As Object)
         Dim myclient As System.Net.Sockets.TcpClient = client
@@ -66,7 +67,7 @@ Partial Public Class Frmmain
         Catch ex As Exception
         End Try
         Try
-            If myclient Is client Then BeginInvoke(New DelegateTelnet(AddressOf Telnet_text), New Object() {Nothing})
+            BeginInvoke(New MethodInvoker(Sub() If myclient Is client Then Telnet_text(Nothing)))
         Catch ex As Exception
         End Try
     End Sub

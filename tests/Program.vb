@@ -23,7 +23,7 @@ Module Program
         ticker.Start()
         For Each t As Type In GetType(Program).Assembly.GetTypes().OrderBy(Function(x) x.Name)
             For Each m In t.GetMethods().Where(Function(x) x.Name.StartsWith("Test_")).OrderBy(Function(x) x.Name)
-                If args.Length > 0 AndAlso Not m.Name.Contains(args(0)) Then Continue For
+                If args.Length > 0 AndAlso Not (t.Name & "." & m.Name).Contains(args(0)) Then Continue For
                 Run(m)
             Next
         Next
@@ -112,4 +112,38 @@ Module Program
             Threading.Thread.Sleep(20)
         End While
     End Sub
+End Module
+
+' The receiver stand-in and the session with it.
+Module Box
+    Public Const Root As String = "/tmp/ufsbox"
+
+    ' Lays out a box afresh and starts it.
+    Public Sub Start(ByVal model As String, ByVal layout As String)
+        Dim p As Process = Process.Start(New ProcessStartInfo("bash", Environment.GetEnvironmentVariable("BOX_START") & " " & model & " " & layout & " fresh") With {.UseShellExecute = False})
+        p.WaitForExit()
+        Check(p.ExitCode = 0, "box did not start")
+        Window.Show()
+    End Sub
+
+    ' Fills in the stand-in's login and presses Connect (answering what Init shows).
+    Public Sub Connect(ByVal ParamArray answers() As Object)
+        If Window.CmdConnect.Text = Window.Lang(17) Then Window.CmdConnect.PerformClick()
+        Window.TxtIp.Text = "127.0.0.1"
+        Window.TxtTUser.Text = "root"
+        Window.TxtTpassw.Text = "ufsbox"
+        Window.TxtFuser.Text = "root"
+        Window.TxtFpassw.Text = "ufsbox"
+        Answer(answers)
+        Window.CmdConnect.PerformClick()
+        Check(Window.CmdConnect.Text = Window.Lang(17), "not connected: " & Right(Window.TxtTelnet.Text, 300))
+    End Sub
+
+    Public Function Items(ByVal list As ListBox) As String
+        Return String.Join(",", list.Items.Cast(Of Object).Select(Function(x) x.ToString))
+    End Function
+
+    Public Function Read(ByVal boxpath As String) As String
+        Return If(File.Exists(Root & boxpath), File.ReadAllText(Root & boxpath), "(missing)")
+    End Function
 End Module
