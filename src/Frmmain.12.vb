@@ -74,7 +74,7 @@ Partial Public Class Frmmain
 
     ''' <summary>
     ''' The text in the first n bytes of readBuffer, without telnet option bytes (IAC sequences),
-    ''' CRs and terminal escape codes other than colours.
+    ''' CRs and terminal escape codes other than colours (a bare reset, ESC[m, goes too).
     ''' </summary>
     Private Function Telnet_clean(ByVal n As Integer) As String
         Dim data As New List(Of Byte)
@@ -96,7 +96,7 @@ Partial Public Class Frmmain
             i += 1
         End While
         Dim S As String = enc.GetString(data.ToArray).Replace(vbCr, "")
-        Return System.Text.RegularExpressions.Regex.Replace(S, Chr(27) & "(\[[0-9;?]*[A-Za-ln-z]|[^\[])", "")
+        Return System.Text.RegularExpressions.Regex.Replace(S, Chr(27) & "(\[[0-9;?]*[A-Za-ln-z]|\[m|[^\[])", "")
     End Function
 
     ''' <summary>

@@ -58,10 +58,10 @@ Partial Public Class Frmmain
 
         Val = WachU("cd " + BA_dir + "/ba/" + t0)
 
-        ' This takes the text after the last backslash as the remote archive name. For
+        ' This takes the text after the last path separator as the remote archive name. For
         ' "C:\b\img.tar.gz", InStrRev gives 5, i1 is 6, and Mid takes 15 - 6 + 1 = 10 chars,
-        ' "img.tar.gz". With no backslash, i1 is 1 and the whole string is used.
-        i1 = InStrRev(localfile, "\") + 1
+        ' "img.tar.gz". With no separator, i1 is 1 and the whole string is used.
+        i1 = InStrRev(localfile, Path.DirectorySeparatorChar) + 1
         tafile = Trim(Mid(localfile, i1, Len(localfile) - i1 + 1))
 
         ToolStripStatusLabel5.Text = "Creating " + tafile

@@ -61,7 +61,9 @@ Module Program
                 Dim p As String = w
                 Answers.Enqueue(Sub(f) File_dialog(f, p))
             Else
-                Answers.Enqueue(w)
+                ' Posted, so that a message box it opens is answered from this timer too.
+                Dim a As [Delegate] = w
+                Answers.Enqueue(Sub(f) f.BeginInvoke(Sub() a.DynamicInvoke(f)))
             End If
         Next
     End Sub
@@ -85,12 +87,9 @@ Module Program
     End Sub
 
     Private Sub Answer_dialogs(ByVal sender As Object, ByVal e As EventArgs)
+        Handled.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If f Is Window OrElse TypeOf f Is FrmWait OrElse Not f.Visible OrElse Not f.Modal Then
-                Handled.Remove(f)
-                Continue For
-            End If
-            If Handled.Contains(f) Then Continue For
+            If f Is Window OrElse TypeOf f Is FrmWait OrElse Not f.Visible OrElse Not f.Modal OrElse Handled.Contains(f) Then Continue For
             Handled.Add(f)
             Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If text IsNot Nothing Then Seen.Add(CStr(text.GetValue(f)))
@@ -146,4 +145,30 @@ Module Box
     Public Function Read(ByVal boxpath As String) As String
         Return If(File.Exists(Root & boxpath), File.ReadAllText(Root & boxpath), "(missing)")
     End Function
+End Module
+
+' Answers for the program's own dialogs.
+Module Dialogs
+    ' ImageName: types each name in turn and presses OK (a refused name keeps it open).
+    Public Function Name(ByVal ParamArray names() As String) As Action(Of Form)
+        Return Sub(f)
+                   For Each n As String In names
+                       CType(f, ImageName).TextImage.Text = n
+                       CType(f, ImageName).CmdOk.PerformClick()
+                   Next
+               End Sub
+    End Function
+
+    ' FrmPlugin: ticks the plugin at index i and presses OK.
+    Public Function Plugin(ByVal i As Integer) As Action(Of Form)
+        Return Sub(f)
+                   CType(f, FrmPlugin).LstPlugin.SetItemChecked(i, True)
+                   CType(f, FrmPlugin).CmdOk.PerformClick()
+               End Sub
+    End Function
+
+    ' A private handler of the main window, as a drag and drop raises it.
+    Public Sub Raise(ByVal handler As String, ByVal list As ListBox, ByVal e As EventArgs)
+        GetType(Frmmain).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Window, New Object() {list, e})
+    End Sub
 End Module
