@@ -97,10 +97,10 @@ Partial Public Class Frmmain
                 End If
 
                 BA_Imagename = OpenFileDialog1.FileName
-                ' Keeps the text after the last backslash, e.g. "C:\x\ba.tar.gz" gives
-                ' "ba.tar.gz". With no backslash InStrRev returns 0, t1 is 1 and the whole name is
+                ' Keeps the text after the last path separator, e.g. "C:\x\ba.tar.gz" gives
+                ' "ba.tar.gz". With no separator InStrRev returns 0, t1 is 1 and the whole name is
                 ' kept.
-                Dim t1 As Integer = InStrRev(BA_Imagename, "\") + 1
+                Dim t1 As Integer = InStrRev(BA_Imagename, Path.DirectorySeparatorChar) + 1
                 Dim tmp2 As String = Mid(BA_Imagename, t1, Len(BA_Imagename) - t1 + 1)
 
                 Cursor.Current = Cursors.WaitCursor
@@ -280,7 +280,7 @@ Partial Public Class Frmmain
                                     Else
                                         SendCMD("n")
                                         S = WachU("n")
-                                        S = "ok"
+                                        S = "Installation finished"
                                     End If
                                     B_end = True
                                     GoTo SyncAndReport
@@ -340,7 +340,7 @@ Partial Public Class Frmmain
                                 FrmWait.Refresh()
 
                                 BA_Imagename = OpenFileDialog1.FileName
-                                t1 = InStrRev(BA_Imagename, "\") + 1
+                                t1 = InStrRev(BA_Imagename, Path.DirectorySeparatorChar) + 1
                                 tmp2 = Mid(BA_Imagename, t1, Len(BA_Imagename) - t1 + 1)
 
                                 Cursor.Current = Cursors.WaitCursor
