@@ -232,7 +232,7 @@ Partial Public Class Frmmain
 
         dia = dia1 + "/settings"
 
-        dia2 = varSettings(BA_dir + " / BA / " + t0)
+        dia2 = varSettings(BA_dir + "/ba/" + t0)
 
         dia1 = BA_dir + "/ba/" + t0 + dia2 + "/settings*"
         SendCMD("cp " + dia1 + " " + dia)
@@ -502,9 +502,9 @@ Partial Public Class Frmmain
         ToolStripStatusLabel5.Text = "Remove channels..."
         Me.Refresh()
 
-        ' Existing channel files are cleared before the copies, so nothing from the old list
-        ' remains beside the new files.
-        Call Clean_channels(BA_dir + "/ba/" + t0)
+        ' The current image's channel files are cleared before the copies, so nothing from the
+        ' old list remains beside the new files.
+        Call Clean_channels(varSettings(""))
 
         Me.Refresh()
 
@@ -514,7 +514,7 @@ Partial Public Class Frmmain
         dia0 = varSettings("")
 
         dir = dia0
-        dia2 = varSettings(BA_dir + " / BA / " + t0)
+        dia2 = varSettings(BA_dir + "/ba/" + t0)
 
         ' The bouquets* pattern is expanded by the box's shell. Each matching file lands in the
         ' settings directory under its own name.

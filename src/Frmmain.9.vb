@@ -240,15 +240,15 @@ Partial Public Class Frmmain
 
         Destfolder1 = ""
         var1 = ""
-        ' A destination under /usr/local/share/ is swapped for the path from var. Either result is
-        ' prefixed with the image's ba folder, except for "Flash", which uses the path as
-        ' returned.
+        ' A destination under /usr/local/share/ is the enigma2 folder behind the path from var.
+        ' Either result is prefixed with the image's ba folder, except for "Flash", which uses
+        ' the path as returned.
         If Not file = "Flash" Then
             Destfolder = varSettings(BA_dir & "/ba/" & file)
             var1 = var(BA_dir & "/ba/" & file)
 
             If Destfolder.StartsWith("/usr/local/share/") Then
-                Destfolder1 = folder & "/ba/" & file & var1
+                Destfolder1 = folder & "/ba/" & file & var1 & "/usr/local/share/enigma2"
             Else
                 Destfolder1 = folder & "/ba/" & file & Destfolder
             End If
@@ -257,7 +257,7 @@ Partial Public Class Frmmain
             var1 = var("")
             Destfolder = varSettings("")
             If Destfolder.StartsWith("/usr/local/share/") Then
-                Destfolder1 = var1
+                Destfolder1 = var1 & "/usr/local/share/enigma2"
             Else
                 Destfolder1 = Destfolder
             End If

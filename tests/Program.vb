@@ -43,6 +43,7 @@ Module Program
             Dim inner As Exception = If(ex.InnerException, ex)
             failed += 1
             Console.WriteLine("FAIL " & m.Name & ": " & inner.Message)
+            Console.WriteLine("     telnet: " & Right(Window.TxtTelnet.Text, 600).Replace(vbLf, vbLf & "     "))
         End Try
     End Sub
 

@@ -24,6 +24,7 @@ Module T3_Images
     End Sub
 
     Public Sub Test_B_install_from_PC_uploads_and_installs()
+        If Directory.Exists(PC) Then Directory.Delete(PC, True)
         Directory.CreateDirectory(PC)
         File.Copy(Root & "/media/sda1/UFS_Images/E2-test.tar.gz", PC & "/Mine.tar.gz", True)
         Answer(PC & "/Mine.tar.gz", Name("Mine"), DialogResult.No, DialogResult.OK)
