@@ -49,4 +49,17 @@ Partial Public Class Frmmain
         InstallToolStripMenuItem_Click(sender, e)
     End Sub
 
+    ''' <summary>
+    ''' Writes data by FTP to the box's file remotefile (a path from the box's root), as the login
+    ''' fields say; the tool windows send their files this way.
+    ''' </summary>
+    Public Sub FTP_upload(ByVal remotefile As String, ByVal data() As Byte)
+        Dim user1 As String = "root"
+        If TxtFuser.Text <> "" Then user1 = TxtFuser.Text
+        Using ftp As New WebClient
+            ftp.Credentials = New NetworkCredential(user1, TxtFpassw.Text)
+            ftp.UploadData("ftp://" & TxtIp.Text & ":21/%2F" & remotefile, data)
+        End Using
+    End Sub
+
 End Class

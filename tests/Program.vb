@@ -21,6 +21,7 @@ Module Program
         Dim ticker As New Timer With {.Interval = 100}
         AddHandler ticker.Tick, AddressOf Answer_dialogs
         ticker.Start()
+        Window.B_end = True ' no answer awaited from a box yet
         For Each t As Type In GetType(Program).Assembly.GetTypes().OrderBy(Function(x) x.Name)
             For Each m In t.GetMethods().Where(Function(x) x.Name.StartsWith("Test_")).OrderBy(Function(x) x.Name)
                 If args.Length > 0 AndAlso Not (t.Name & "." & m.Name).Contains(args(0)) Then Continue For
@@ -80,7 +81,7 @@ Module Program
             Next
         End While
         If p = "" Then
-            f.DialogResult = DialogResult.Cancel
+            all.OfType(Of Button).First(Function(b) b.Text.Contains("Cancel")).PerformClick()
             Return
         End If
         all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = p
@@ -88,10 +89,12 @@ Module Program
     End Sub
 
     Private Sub Answer_dialogs(ByVal sender As Object, ByVal e As EventArgs)
-        Handled.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible)
+        ' A window that is still talking to the box (filling itself) is answered once it is done.
+        If Not Window.B_end Then Exit Sub
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f Is Window OrElse TypeOf f Is FrmWait OrElse Not f.Visible OrElse Not f.Modal OrElse Handled.Contains(f) Then Continue For
             Handled.Add(f)
+            AddHandler f.VisibleChanged, Sub() If Not f.Visible Then Handled.Remove(f)
             Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If text IsNot Nothing Then Seen.Add(CStr(text.GetValue(f)))
             If Answers.Count = 0 Then
@@ -99,6 +102,7 @@ Module Program
                 Console.WriteLine("     unexpected window " & f.Text & " " & If(Seen.Count > 1, Seen(Seen.Count - 2), ""))
                 f.DialogResult = DialogResult.Cancel
             Else
+                If Environment.GetEnvironmentVariable("TEST_TRACE") <> "" Then Console.WriteLine("     answer " & f.GetType().Name & " " & f.Text)
                 Answers.Dequeue()(f)
             End If
         Next
