@@ -102,7 +102,6 @@ Module Program
                 Console.WriteLine("     unexpected window " & f.Text & " " & If(Seen.Count > 1, Seen(Seen.Count - 2), ""))
                 f.DialogResult = DialogResult.Cancel
             Else
-                If Environment.GetEnvironmentVariable("TEST_TRACE") <> "" Then Console.WriteLine("     answer " & f.GetType().Name & " " & f.Text)
                 Answers.Dequeue()(f)
             End If
         Next
