@@ -34,10 +34,10 @@ Public Class FrmBootp
         S_folder = Frmmain.BA_dir & "/ba/" & S_image
         If S_image = "Flash" Then S_folder = ""
         Text = "bootp.conf / bootp2.conf of " & S_image
-        Frmmain.SendCMD("cat " & S_folder & "/bootp.conf")
-        TxtBootp.Text = Frmmain.WachU("cat " & S_folder & "/bootp.conf").Replace(vbLf, vbCrLf)
-        Frmmain.SendCMD("cat " & S_folder & "/bootp2.conf")
-        TxtBootp2.Text = Frmmain.WachU("cat " & S_folder & "/bootp2.conf").Replace(vbLf, vbCrLf)
+        Frmmain.SendCMD("cat " & S_folder & "/bootp.conf 2>/dev/null")
+        TxtBootp.Text = Frmmain.WachU("cat " & S_folder & "/bootp.conf 2>/dev/null").Replace(vbLf, vbCrLf)
+        Frmmain.SendCMD("cat " & S_folder & "/bootp2.conf 2>/dev/null")
+        TxtBootp2.Text = Frmmain.WachU("cat " & S_folder & "/bootp2.conf 2>/dev/null").Replace(vbLf, vbCrLf)
     End Sub
 
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click

@@ -17,6 +17,7 @@ Partial Public Class Frmmain
         Try
             B_Telnet = True
             B_Telnet_Login = False
+            S_recv = ""
             client = New System.Net.Sockets.TcpClient(Trim(TxtIp.Text), 23)
             ThreadTrace = New System.Threading.Thread(New System.Threading.ParameterizedThreadStart(AddressOf receive))
             ThreadTrace.IsBackground = True

@@ -41,6 +41,7 @@ Partial Public Class Frmmain
 
         Refresh_ImageList()
         I_boot = Math.Max(0, LstImages.FindStringExact(ToolStripStatusLabel3.Text))
+        LstImages.Refresh()
         Refresh_UFS()
 
         CheckBox1.Checked = B_Flash
@@ -59,19 +60,24 @@ Partial Public Class Frmmain
     End Sub
 
     ''' <summary>
-    ''' "Flash" first, then the image folders in BA_dir/ba. I_boot is left to the callers.
+    ''' "Flash" first, then the image folders in BA_dir/ba. I_boot keeps naming the same image,
+    ''' or the boot image of ToolStripStatusLabel3 once that name is gone (renamed).
     ''' </summary>
     Public Sub Refresh_ImageList()
         Dim S As String
+        Dim S_boot As String = ""
+        If I_boot < LstImages.Items.Count Then S_boot = LstImages.Items(I_boot)
         LstImages.Items.Clear()
         LstImages.Items.Add("Flash")
         If B_BAinstalled Then
-            SendCMD("ls -1p " & BA_dir & "/ba | grep '/$'")
-            S = WachU("ls -1p " & BA_dir & "/ba | grep '/$'")
+            SendCMD("ls -1p " & BA_dir & "/ba 2>/dev/null | grep '/$'")
+            S = WachU("ls -1p " & BA_dir & "/ba 2>/dev/null | grep '/$'")
             For Each S_name As String In S.Split(vbLf)
                 If S_name <> "" Then LstImages.Items.Add(S_name.TrimEnd("/"c))
             Next
         End If
+        I_boot = LstImages.FindStringExact(S_boot)
+        If I_boot = -1 Then I_boot = Math.Max(0, LstImages.FindStringExact(ToolStripStatusLabel3.Text))
         LstImages.Refresh()
     End Sub
 
@@ -124,7 +130,8 @@ Partial Public Class Frmmain
         CmdConnect.Enabled = B_on
         CmdReboot.Enabled = B_on
         CmdRefresh.Enabled = B_box
-        CmdInstalBA.Enabled = B_box
+        ' Only the states for which CmdInstalBA_Click has an upload folder (flashdir).
+        CmdInstalBA.Enabled = B_box And ((B_Flash And Not B_tf7700) Or (B_E2image And B_tf7700))
         CmdUsb.Enabled = B_box
         CmdFlashTool.Enabled = B_box
         CmdMini.Enabled = B_box

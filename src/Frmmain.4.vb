@@ -164,7 +164,7 @@ Partial Public Class Frmmain
         If B_timeout = True Then Return (True)
 
 
-        If B_AbortPlugin = False And FrmPlugin.LstPlugin.CheckedItems.Count > 0 And (B_Flash = False Or B_E2flash = True) Then
+        If ChkPlugins.Checked And B_AbortPlugin = False And FrmPlugin.LstPlugin.CheckedItems.Count > 0 And (B_Flash = False Or B_E2flash = True) Then
             ToolStripStatusLabel5.Text = "Copy Plugins ..."
             Debug.Print(FrmPlugin.LstPlugin.CheckedItems.Count)
 

@@ -240,13 +240,6 @@ Partial Public Class Frmmain
                     CopyBootp2confToCurrentImageToolStripMenuItem.Enabled = True
                     EditBootpbootp2ToolStripMenuItem.Enabled = True
                 End If
-                If LstImages.SelectedIndex = 0 Then
-                    RenameImageToolStripMenuItem.Enabled = False
-                    BackupImageToolStripMenuItem.Enabled = False
-                Else
-                    RenameImageToolStripMenuItem.Enabled = True
-                    BackupImageToolStripMenuItem.Enabled = True
-                End If
                 If B_E2image Then
                     SaveSettingsToolStripMenuItem.Enabled = True
                     SaveBootpconfToDiskToolStripMenuItem.Enabled = True
@@ -268,6 +261,13 @@ Partial Public Class Frmmain
                     LoadChannelsFromDiskToolStripMenuItem.Enabled = True
                     EditBootpbootp2ToolStripMenuItem.Enabled = True
                 End If
+            End If
+            If LstImages.SelectedIndex = 0 Then
+                RenameImageToolStripMenuItem.Enabled = False
+                BackupImageToolStripMenuItem.Enabled = False
+            Else
+                RenameImageToolStripMenuItem.Enabled = True
+                BackupImageToolStripMenuItem.Enabled = True
             End If
             If LstImages.SelectedIndex = 0 Then
                 CloneImageToolStripMenuItem.Enabled = False

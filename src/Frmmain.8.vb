@@ -35,7 +35,7 @@ Partial Public Class Frmmain
         SaveFileDialog1.Filter = "tar.gz files (*.tar.gz)|*.tar.gz|All files (*.*)|*.*"
         SaveFileDialog1.FilterIndex = 1
         SaveFileDialog1.Title = "Save Backup"
-        SaveFileDialog1.FileName = t0
+        SaveFileDialog1.FileName = t0 & ".tar.gz"
 
         ' When the dialog is cancelled, Init runs as well as the button reset, the same as at the
         ' end of a finished backup.

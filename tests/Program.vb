@@ -84,7 +84,8 @@ Module Program
             all.OfType(Of Button).First(Function(b) b.Text.Contains("Cancel")).PerformClick()
             Return
         End If
-        all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = p
+        ' A folder (ending in "/") is where the dialog opens: the suggested name is kept.
+        If Not p.EndsWith("/") Then all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = p
         all.OfType(Of Button).First(Function(b) b.Text.Contains("Open") Or b.Text.Contains("Save")).PerformClick()
     End Sub
 
@@ -140,6 +141,14 @@ Module Box
         Answer(answers)
         Window.CmdConnect.PerformClick()
         Check(Window.CmdConnect.Text = Window.Lang(17), "not connected: " & Right(Window.TxtTelnet.Text, 300))
+    End Sub
+
+    ' A real right click (xdotool) on the image's entry; the image menu it opens is closed again.
+    Public Sub Right_click(ByVal image As String)
+        Dim r = Window.LstImages.RectangleToScreen(Window.LstImages.GetItemRectangle(Window.LstImages.FindStringExact(image)))
+        Process.Start("xdotool", "mousemove " & r.X + 5 & " " & r.Y + 5 & " click 3").WaitForExit()
+        Pump(1)
+        Window.ContextMenuStrip1.Close()
     End Sub
 
     Public Function Items(ByVal list As ListBox) As String

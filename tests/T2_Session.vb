@@ -18,7 +18,7 @@ Module T2_Session
         Check(Items(Window.LstUFS) = "E2-test.tar.gz,Plain-test.tar.gz", "archives: " & Items(Window.LstUFS))
         Check(Window.ToolStripStatusLabel3.Text = "E2img", "boot image: " & Window.ToolStripStatusLabel3.Text)
         Check(Window.CheckBox4.Checked And Window.CheckBox5.Checked And Not Window.CheckBox1.Checked And Window.ChkE2image.Checked And Not Window.CheckBox3.Checked, "flags")
-        Check(Window.BA_dir = "/media/sda1/ba" And Window.Cmdinstall.Enabled And Not Window.CmdMultip.Enabled, "BA_dir " & Window.BA_dir)
+        Check(Window.BA_dir = "/media/sda1/ba" And Window.Cmdinstall.Enabled And Not Window.CmdMultip.Enabled And Not Window.CmdInstalBA.Enabled, "BA_dir " & Window.BA_dir)
     End Sub
 
     Public Sub Test_C_refresh_shows_a_change_on_the_box()

@@ -31,6 +31,9 @@ Module T3_Images
         Window.Cmdinstall.PerformClick()
         Check(File.Exists(Root & "/media/sda1/UFS_Images/Mine.tar.gz") And Items(Window.LstUFS).Contains("Mine.tar.gz"), "archive uploaded")
         Check(Read(BA & "Mine/var/usr/local/share/enigma2/settings").Contains("of image E2img"), "image installed, settings " & Read(BA & "Mine/var/usr/local/share/enigma2/settings"))
+        Check(Read(BA & "Mine/var/usr/lib/enigma2/python/Plugins/Extensions/PluginTwo/plugin.py") = "(missing)", "plugins copied with Copy Plugins off")
+        Dim I_boot As Integer = GetType(Frmmain).GetField("I_boot", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Window)
+        Check(Window.LstImages.Items(I_boot) = "New_1", "blue entry " & Window.LstImages.Items(I_boot))
     End Sub
 
     Public Sub Test_C_install_single_part_answers_extract_questions()
@@ -66,9 +69,11 @@ Module T3_Images
         Check(Read("/media/sda1/ba/.baboot").Trim = "Plainimg", ".baboot " & Read("/media/sda1/ba/.baboot"))
     End Sub
 
-    Public Sub Test_G_rename_refuses_existing_name()
+    Public Sub Test_G_rename_refuses_existing_name_and_is_off_for_Flash()
         Window.CmdRefresh.PerformClick()
-        Window.LstImages.SelectedItem = "Plainimg"
+        Right_click("Flash")
+        Check(Not Window.RenameImageToolStripMenuItem.Enabled And Not Window.BackupImageToolStripMenuItem.Enabled, "rename or backup on for Flash")
+        Right_click("Plainimg")
         Answer(Name("E2img", "Plain2"), DialogResult.OK, DialogResult.OK)
         Window.RenameImageToolStripMenuItem.PerformClick()
         Check(Seen(0).Contains("exists already"), "refused: " & String.Join("|", Seen))
@@ -77,7 +82,7 @@ Module T3_Images
     End Sub
 
     Public Sub Test_H_delete_image()
-        Window.LstImages.SelectedItem = "Single"
+        Right_click("Single")
         Answer(DialogResult.Yes, DialogResult.OK)
         Window.DeleteImageToolStripMenuItem.PerformClick()
         Check(Not Directory.Exists(Root & BA & "Single") And Not Items(Window.LstImages).Contains("Single"), "image left")
@@ -92,7 +97,8 @@ Module T3_Images
 
     Public Sub Test_J_backup_to_PC_and_by_drag()
         Window.LstImages.SelectedItem = "Clone"
-        Answer(DialogResult.Yes, PC & "/Clone.tar.gz")
+        Window.SaveFileDialog1.InitialDirectory = PC
+        Answer(DialogResult.Yes, PC & "/")
         Window.BackupImageToolStripMenuItem.PerformClick()
         Check(File.Exists(Root & "/media/sda1/UFS_Images/Clone.tar.gz") And New FileInfo(PC & "/Clone.tar.gz").Length = New FileInfo(Root & "/media/sda1/UFS_Images/Clone.tar.gz").Length, "backup")
         Window.LstImages.SelectedItem = "E2img"

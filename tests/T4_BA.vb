@@ -1,5 +1,5 @@
-' Install BA: a factory box from flash (boot menu, second boot loader), an update, and the E2
-' flash path with the device choice, its Cancel, and the mpi.log lines.
+' Install BA: a factory box from flash (boot menu, second boot loader), an update, the E2 flash
+' path with the device choice, its Cancel, and the mpi.log lines, and a UFS922 from flash.
 Module T4_BA
     Private PC As String = Path.Combine(Path.GetTempPath(), "ufs-ba")
 
@@ -46,6 +46,14 @@ Module T4_BA
         Check(Seen.Contains("ba Installed") And Read("/media/sda1/ba/ba.sh") <> "(missing)", "E2 install: " & String.Join("|", Seen))
         Pump(3)
         Check(Window.CmdConnect.Text = Window.Lang(16), "the box reboots after an E2 flash install")
+    End Sub
+
+    Public Sub Test_D_install_BA_on_UFS922_flash_box()
+        Start("ufs922", "factory")
+        Connect(DialogResult.OK)
+        Answer(DialogResult.Yes, PC & "/ba.tar.gz", DialogResult.OK, DialogResult.OK)
+        Window.CmdInstalBA.PerformClick()
+        Check(Seen.Contains("ba Installed") And Read("/mnt/hdd0/ba/.multipart").Contains("started"), "installed: " & String.Join("|", Seen))
     End Sub
 
 End Module

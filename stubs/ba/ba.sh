@@ -102,7 +102,7 @@ update)
 patch)
     no_disk; do_install "$disk"
     printf '#!/bin/sh\n%s/bainit\n' "$inst" > /config/start.sh && chmod 755 /config/start.sh
-    echo "Patch finished" ;;
+    echo "Extract finished" ;;
 *)
     echo "usage: ba.sh e2ba_extract|extract ARCHIVE NAME | delete NAME | start_multipart | install | update | patch"
     exit 1 ;;
