@@ -8,6 +8,7 @@ Partial Public Class Frmmain
     Private Sub Frmmain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' FormClosing calls client.Close(), so an unconnected client stands in until Connect.
         client = New System.Net.Sockets.TcpClient
+        AddHandler Application.Idle, AddressOf Timeout_end
         Directory.CreateDirectory(Application.StartupPath & "\logs")
         Langues_Files()
         If File.Exists(S_settings) Then XmlSettings.Load(S_settings)

@@ -4,6 +4,8 @@ Partial Public Class Frmmain
     ' What the box printed since the last SendCMD: CRs and escape codes dropped, colours kept
     ' (SelPlugin and fill_channellist read them).
     Private S_recv As String = ""
+    ' The modal windows open when the last wait began: the job that waited runs in them.
+    Private I_modal As Integer
 
     Private Sub CmdConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnect.Click
         Dim S_error As String = "login failed"
@@ -143,13 +145,14 @@ Partial Public Class Frmmain
     ''' it printed between the echo of the command and the next prompt, joined by vbLf, or all that
     ''' follows the echo when one of the questions in S_ask shows first. Timer2's timeout and a
     ''' dropped line end the wait through B_end; after a timeout the job's later waits return "" at
-    ''' once (B_timeout stays set until the next job, see Buttons).
+    ''' once (B_timeout stays set until the job has ended, see Timeout_end).
     ''' </summary>
     Private Function Wach(ByVal cmd As String, ByVal ParamArray S_ask() As String) As String
         Dim S_out As String = ""
         Dim B_ask As Boolean = False
         Dim i As Integer
         If B_timeout Then Return ""
+        I_modal = Modal_count()
         I_timeout = 40
         Timer2.Enabled = True
         Do
@@ -190,6 +193,19 @@ Partial Public Class Frmmain
         If j < cmd.Length Then Return -1
         Return S_recv.IndexOf(vbLf, k)
     End Function
+
+    Private Function Modal_count() As Integer
+        Return Application.OpenForms.Cast(Of Form).Count(Function(f) f.Modal)
+    End Function
+
+    ''' <summary>
+    ''' Application.Idle: when the loop that started the last wait's job (no more modal windows
+    ''' open than when that wait began) waits for the user again, the job has ended, and the next
+    ''' job waits for the box again after a timeout.
+    ''' </summary>
+    Private Sub Timeout_end(ByVal sender As Object, ByVal e As EventArgs)
+        If Modal_count() <= I_modal Then B_timeout = False
+    End Sub
 
     Public Function WachU(ByVal cmd As String) As String
         Return Wach(cmd)

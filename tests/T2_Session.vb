@@ -27,13 +27,19 @@ Module T2_Session
         Check(Items(Window.LstImages) = "Flash,E2img,Newimg,Plainimg", "images: " & Items(Window.LstImages))
     End Sub
 
-    Public Sub Test_D_wait_without_answer_ends_by_timeout()
+    Public Sub Test_D_wait_without_answer_ends_by_timeout_and_next_job_waits()
         Window.Timer2.Interval = 10
         Answer(DialogResult.OK)
-        Window.SendCMD("sleep 30")
-        Dim S As String = Window.WachU("sleep 30")
+        Window.SendCMD("sleep 3")
+        Dim S As String = Window.WachU("sleep 3")
         Window.Timer2.Interval = 60000
         Check(S = "" And Seen(0).Contains("Timeout"), "timeout: " & String.Join("|", Seen))
+        Pump(4)
+        Application.RaiseIdle(EventArgs.Empty) ' the window waits for the user again
+        Window.ChkMini.Checked = False ' no message that would wait for a wait that came back at once
+        Window.CmdRefresh.PerformClick()
+        Window.ChkMini.Checked = True
+        Check(Items(Window.LstImages) = "Flash,E2img,Newimg,Plainimg", "images after the timeout: " & Items(Window.LstImages))
         Window.Disconnect()
     End Sub
 
