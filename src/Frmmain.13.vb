@@ -39,9 +39,9 @@ Partial Public Class Frmmain
         B_E2image = WachU("ls /usr/bin/enigma2 2>/dev/null | wc -l") = "1"
         B_E2flash = B_Flash And B_E2image
 
+        ' No entry is marked yet: the rebuilt list marks the boot image of ToolStripStatusLabel3.
+        I_boot = LstImages.Items.Count
         Refresh_ImageList()
-        I_boot = Math.Max(0, LstImages.FindStringExact(ToolStripStatusLabel3.Text))
-        LstImages.Refresh()
         Refresh_UFS()
 
         CheckBox1.Checked = B_Flash
@@ -61,7 +61,7 @@ Partial Public Class Frmmain
 
     ''' <summary>
     ''' "Flash" first, then the image folders in BA_dir/ba. I_boot keeps naming the same image,
-    ''' or the boot image of ToolStripStatusLabel3 once that name is gone (renamed).
+    ''' or the boot image of ToolStripStatusLabel3 when none was marked or that name is gone.
     ''' </summary>
     Public Sub Refresh_ImageList()
         Dim S As String
@@ -121,12 +121,11 @@ Partial Public Class Frmmain
     End Sub
 
     ''' <summary>
-    ''' False disables every command while a job runs and starts the job without a timeout; True
-    ''' enables what the connection and the box's state allow.
+    ''' False disables every command while a job runs; True enables what the connection and the
+    ''' box's state allow.
     ''' </summary>
     Public Sub Buttons(ByVal B_on As Boolean)
         Dim B_box As Boolean = B_on And B_Telnet_Login
-        If Not B_on Then B_timeout = False
         CmdConnect.Enabled = B_on
         CmdReboot.Enabled = B_on
         CmdRefresh.Enabled = B_box
