@@ -95,6 +95,8 @@ Module Program
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f Is Window OrElse TypeOf f Is FrmWait OrElse Not f.Visible OrElse Not f.Modal OrElse Handled.Contains(f) Then Continue For
             Handled.Add(f)
+            ' Mono's finalizer of a closed dialog can crash the run (GDI+ InvalidParameter at exit).
+            GC.SuppressFinalize(f)
             AddHandler f.VisibleChanged, Sub() If Not f.Visible Then Handled.Remove(f)
             Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If text IsNot Nothing Then Seen.Add(CStr(text.GetValue(f)))
