@@ -13,6 +13,7 @@ Partial Public Class Frmmain
     Private Delegate Sub DelegateTelnet(ByVal strData As String)
 
     Private Sub SaveBootp2confToDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveBootp2confToDiskToolStripMenuItem.Click
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         Dim checker As String = LstImages.Items(LstImages.SelectedIndex)
         Dim src As String
         ' BA_dir is kept as is only for flash on a ufs922 without E2flash; in every other case its
@@ -87,6 +88,7 @@ Partial Public Class Frmmain
     End Sub
 
     Private Sub LoadBootp2confToDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadBootp2confToDiskToolStripMenuItem.Click
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         Dim checker As String = LstImages.Items(LstImages.SelectedIndex)
 
         OpenFileDialog2.Filter = "All files (*.*)|*.*"
@@ -128,6 +130,8 @@ Partial Public Class Frmmain
         End If
         Dim ftp As String = ""
         ftp = src & "/ba/" & checker & "/bootp2.conf"
+        ' As in Save, the "Flash" entry is the root-level bootp2.conf.
+        If checker = "Flash" Then ftp = "/bootp2.conf"
 
         Dim ftpBs As String = "ftp://" & TxtIp.Text & ":21/%2F" & ftp
         Dim request As FtpWebRequest = DirectCast(WebRequest.Create(ftpBs), FtpWebRequest)
@@ -147,9 +151,10 @@ Partial Public Class Frmmain
         Dim data As Byte() = IO.File.ReadAllBytes(OpenFileDialog2.FileName)
 
         responseStream = request.GetRequestStream
-        responseStream.Write(data, 0, data.Length)
-        responseStream.Close()
-        responseStream.Dispose()
+        Using responseStream
+            responseStream.Write(data, 0, data.Length)
+            responseStream.Close()
+        End Using
 
         ' Sync is skipped only when B_E2flash and B_bootimagselected are both true.
         If B_E2flash = False Or B_bootimagselected = False Then
@@ -182,7 +187,7 @@ Partial Public Class Frmmain
     ''' </summary>
     Private Sub fill_channellist(ByVal r As String)
         Dim result As String = ""
-        If r <> Nothing And r.StartsWith("ls:") = False Then
+        If r <> Nothing AndAlso r.StartsWith("ls:") = False Then
             r = r.Replace(Chr(27) & "[0m", "")
             Dim arrayString() As String
             ' Colored output is split at each ESC; plain output is split on newlines and spaces

@@ -100,8 +100,8 @@ Partial Public Class Frmmain
     ''' running system.
     ''' </summary>
     Public Function var(ByVal root As String) As String
-        SendCMD("ls " & root & "/var/usr/local/share/enigma2/settings " & root & "/etc/.usbimage 2>/dev/null | wc -l")
-        If WachU("ls " & root & "/var/usr/local/share/enigma2/settings " & root & "/etc/.usbimage 2>/dev/null | wc -l") = "2" Then Return "/var"
+        SendCMD("ls " & QuoteShellArg(root) & "/var/usr/local/share/enigma2/settings " & QuoteShellArg(root) & "/etc/.usbimage 2>/dev/null | wc -l")
+        If WachU("ls " & QuoteShellArg(root) & "/var/usr/local/share/enigma2/settings " & QuoteShellArg(root) & "/etc/.usbimage 2>/dev/null | wc -l") = "2" Then Return "/var"
         Return ""
     End Function
 
@@ -116,8 +116,8 @@ Partial Public Class Frmmain
     ''' Removes the channel lists (bouquets, userbouquets, lamedb) from folder before new ones come.
     ''' </summary>
     Public Sub Clean_channels(ByVal folder As String)
-        SendCMD("rm -f " & folder & "/bouquets.* " & folder & "/userbouquet.* " & folder & "/lamedb")
-        WachU("rm -f " & folder & "/bouquets.* " & folder & "/userbouquet.* " & folder & "/lamedb")
+        SendCMD("rm -f " & QuoteShellArg(folder) & "/bouquets.* " & QuoteShellArg(folder) & "/userbouquet.* " & QuoteShellArg(folder) & "/lamedb")
+        WachU("rm -f " & QuoteShellArg(folder) & "/bouquets.* " & QuoteShellArg(folder) & "/userbouquet.* " & QuoteShellArg(folder) & "/lamedb")
     End Sub
 
     ''' <summary>

@@ -135,7 +135,7 @@ fo:
     ''' embedded ' becomes '\'' (close, escaped quote, reopen), so it's turns into 'it'\''s'.
     ''' Nothing gives ''.
     ''' </summary>
-    Private Shared Function QuoteShellArg(ByVal value As String) As String
+    Friend Shared Function QuoteShellArg(ByVal value As String) As String
         If value Is Nothing Then value = ""
         Return "'" & value.Replace("'", "'\''") & "'"
     End Function

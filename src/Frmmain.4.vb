@@ -23,20 +23,20 @@ Partial Public Class Frmmain
             Clean_channels(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path2)
             ToolStripStatusLabel5.Text = "Copy Channel Settings ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path2)
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path2)
-            SendCMD("cp " & S_image & S_from & "/bouquets* .")
-            S_data = WachU("cp " & S_image & S_from & "/bouquets* .")
-            SendCMD("cp " & S_image & S_from & "/userbouquet.* .")
-            S_data = WachU("cp " & S_image & S_from & "/userbouquet.* .")
-            SendCMD("cp " & S_image & S_from & "/lamedb .")
-            S_data = WachU("cp " & S_image & S_from & "/lamedb .")
-            SendCMD("cp " & S_image & S_from & "/satellites.xml .")
-            S_data = WachU("cp " & S_image & S_from & "/satellites.xml .")
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path & "/etc/tuxbox")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path & "/etc/tuxbox")
-            SendCMD("cp " & S_image & s & "/etc/tuxbox/satellites.xml .")
-            S_data = WachU("cp " & S_image & s & "/etc/tuxbox/satellites.xml .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path2)
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path2)
+            SendCMD("cp " & ShellQuote(S_image) & S_from & "/bouquets* .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_from & "/bouquets* .")
+            SendCMD("cp " & ShellQuote(S_image) & S_from & "/userbouquet.* .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_from & "/userbouquet.* .")
+            SendCMD("cp " & ShellQuote(S_image) & S_from & "/lamedb .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_from & "/lamedb .")
+            SendCMD("cp " & ShellQuote(S_image) & S_from & "/satellites.xml .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_from & "/satellites.xml .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/tuxbox")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/tuxbox")
+            SendCMD("cp " & ShellQuote(S_image) & s & "/etc/tuxbox/satellites.xml .")
+            S_data = WachU("cp " & ShellQuote(S_image) & s & "/etc/tuxbox/satellites.xml .")
         End If
         If B_timeout = True Then Return (True)
 
@@ -45,17 +45,17 @@ Partial Public Class Frmmain
             ToolStripStatusLabel5.Text = "Copy Settings file ..."
             Refresh()
 
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path2)
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path2)
-            SendCMD("cp " & S_image & S_from & "/settings .")
-            S_data = WachU("cp " & S_image & S_from & "/settings .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path2)
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path2)
+            SendCMD("cp " & ShellQuote(S_image) & S_from & "/settings .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_from & "/settings .")
             If B_tf7700 = True Then
                 ToolStripStatusLabel5.Text = "Copy network  interfaces..."
                 Refresh()
-                SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc/network")
-                S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc/network")
-                SendCMD("cp " & S_image & "/var/etc/network/interfaces .")
-                S_data = WachU("cp " & S_image & "/var/etc/network/interfaces .")
+                SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc/network")
+                S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc/network")
+                SendCMD("cp " & ShellQuote(S_image) & "/var/etc/network/interfaces .")
+                S_data = WachU("cp " & ShellQuote(S_image) & "/var/etc/network/interfaces .")
             End If
         End If
         If B_timeout = True Then Return (True)
@@ -64,41 +64,41 @@ Partial Public Class Frmmain
         If ChkPicon.Checked And (B_Flash = False Or B_E2flash = True) Then
             ToolStripStatusLabel5.Text = "Copy Picons ..."
             Refresh()
-            SendCMD("ls " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/local/share/enigma2")
-            S_data = WachU("ls " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/local/share/enigma2")
+            SendCMD("ls " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/local/share/enigma2")
+            S_data = WachU("ls " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/local/share/enigma2")
             If S_data = Nothing Then S_data = " "
             If S_data.Contains("No such file or directory") = False Then
-                SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/local/share/enigma2")
-                S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/local/share/enigma2")
+                SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/local/share/enigma2")
+                S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/local/share/enigma2")
             Else
-                SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/usr/local/share/enigma2")
-                S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/usr/local/share/enigma2")
+                SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/local/share/enigma2")
+                S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/local/share/enigma2")
             End If
-            SendCMD("cp -r " & S_image & s & "/usr/local/share/enigma2/picon .")
-            S_data = WachU("cp -r " & S_image & s & "/usr/local/share/enigma2/picon .")
+            SendCMD("cp -r " & ShellQuote(S_image) & s & "/usr/local/share/enigma2/picon .")
+            S_data = WachU("cp -r " & ShellQuote(S_image) & s & "/usr/local/share/enigma2/picon .")
         End If
         If B_timeout = True Then Return (True)
         If ChkAmount.Checked And (B_Flash = False Or B_E2flash = True) Then
             ToolStripStatusLabel5.Text = "Copy amount.ini ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path & "/usr/automount")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path & "/usr/automount")
-            SendCMD("cp " & S_image & s & "/usr/automount/amount.ini .")
-            S_data = WachU("cp " & S_image & s & "/usr/automount/amount.ini .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/usr/automount")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/usr/automount")
+            SendCMD("cp " & ShellQuote(S_image) & s & "/usr/automount/amount.ini .")
+            S_data = WachU("cp " & ShellQuote(S_image) & s & "/usr/automount/amount.ini .")
 
             ToolStripStatusLabel5.Text = "Copy auto.misc ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/etc")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/etc")
-            SendCMD("cp " & S_image & "/etc/auto.misc .")
-            S_data = WachU("cp " & S_image & "/etc/auto.misc .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/etc")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/etc")
+            SendCMD("cp " & ShellQuote(S_image) & "/etc/auto.misc .")
+            S_data = WachU("cp " & ShellQuote(S_image) & "/etc/auto.misc .")
 
             ToolStripStatusLabel5.Text = "Copy auto.misc ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path & "/etc/automount")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & S_path & "/etc/automount")
-            SendCMD("cp " & S_image & s & "/etc/automount/automounts.xml .")
-            S_data = WachU("cp " & S_image & s & "/etc/automount/automounts.xml .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/automount")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/automount")
+            SendCMD("cp " & ShellQuote(S_image) & s & "/etc/automount/automounts.xml .")
+            S_data = WachU("cp " & ShellQuote(S_image) & s & "/etc/automount/automounts.xml .")
         End If
         If B_timeout = True Then Return (True)
 
@@ -108,58 +108,58 @@ Partial Public Class Frmmain
             Refresh()
 
             If B_tf7700 = True Then
-                SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/bin")
-                S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/bin")
-                SendCMD("cp " & S_image & "/var/bin/*.* .")
-                S_data = WachU("cp " & S_image & "/var/bin/*.* .")
-                SendCMD("cp " & S_image & "/var/bin/* .")
-                S_data = WachU("cp " & S_image & "/var/bin/* .")
+                SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/bin")
+                S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/bin")
+                SendCMD("cp " & ShellQuote(S_image) & "/var/bin/*.* .")
+                S_data = WachU("cp " & ShellQuote(S_image) & "/var/bin/*.* .")
+                SendCMD("cp " & ShellQuote(S_image) & "/var/bin/* .")
+                S_data = WachU("cp " & ShellQuote(S_image) & "/var/bin/* .")
             Else
-                SendCMD("mkdir " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/emu")
-                S_data = WachU("mkdir " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/emu")
+                SendCMD("mkdir " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/emu")
+                S_data = WachU("mkdir " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/emu")
 
-                SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/emu")
-                S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/emu")
-                SendCMD("cp " & S_image & "/var/emu/*.* .")
-                S_data = WachU("cp " & S_image & "/var/emu/*.* .")
-                SendCMD("cp " & S_image & "/var/emu/* .")
-                S_data = WachU("cp " & S_image & "/var/emu/* .")
+                SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/emu")
+                S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/emu")
+                SendCMD("cp " & ShellQuote(S_image) & "/var/emu/*.* .")
+                S_data = WachU("cp " & ShellQuote(S_image) & "/var/emu/*.* .")
+                SendCMD("cp " & ShellQuote(S_image) & "/var/emu/* .")
+                S_data = WachU("cp " & ShellQuote(S_image) & "/var/emu/* .")
             End If
             ToolStripStatusLabel5.Text = "Copy /var/etc ..."
             Refresh()
 
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc")
-            SendCMD("cp " & S_image & "/var/etc/*.* .")
-            S_data = WachU("cp " & S_image & "/var/etc/*.* .")
-            SendCMD("cp " & S_image & "/var/etc/* .")
-            S_data = WachU("cp " & S_image & "/var/etc/* .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc")
+            SendCMD("cp " & ShellQuote(S_image) & "/var/etc/*.* .")
+            S_data = WachU("cp " & ShellQuote(S_image) & "/var/etc/*.* .")
+            SendCMD("cp " & ShellQuote(S_image) & "/var/etc/* .")
+            S_data = WachU("cp " & ShellQuote(S_image) & "/var/etc/* .")
 
             ToolStripStatusLabel5.Text = "Copy /var/etc/autostart/start-config ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc/autostart")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc/autostart")
-            SendCMD("cp " & S_image & "/var/etc/autostart/start-config .")
-            S_data = WachU("cp " & S_image & "/var/etc/autostart/start-config .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc/autostart")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc/autostart")
+            SendCMD("cp " & ShellQuote(S_image) & "/var/etc/autostart/start-config .")
+            S_data = WachU("cp " & ShellQuote(S_image) & "/var/etc/autostart/start-config .")
 
             ToolStripStatusLabel5.Text = "Copy /var/keys ..."
             Refresh()
-            SendCMD("mkdir " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/keys")
-            S_data = WachU("mkdir " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/keys")
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var")
+            SendCMD("mkdir " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/keys")
+            S_data = WachU("mkdir " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/keys")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var")
 
-            SendCMD("cp -r " & S_image & "/var/keys .")
-            S_data = WachU("cp -r " & S_image & "/var/keys .")
+            SendCMD("cp -r " & ShellQuote(S_image) & "/var/keys .")
+            S_data = WachU("cp -r " & ShellQuote(S_image) & "/var/keys .")
 
             ToolStripStatusLabel5.Text = "Copy BlueKey action ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc")
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/etc")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/etc")
 
 
-            SendCMD("cp " & S_image & "/var/etc/blueKey .")
-            S_data = WachU("cp " & S_image & "/var/etc/blueKey .")
+            SendCMD("cp " & ShellQuote(S_image) & "/var/etc/blueKey .")
+            S_data = WachU("cp " & ShellQuote(S_image) & "/var/etc/blueKey .")
         End If
         If B_timeout = True Then Return (True)
 
@@ -169,21 +169,21 @@ Partial Public Class Frmmain
             Debug.Print(FrmPlugin.LstPlugin.CheckedItems.Count)
 
             Refresh()
-            SendCMD("ls " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
-            S_data = WachU("ls " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
+            SendCMD("ls " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
+            S_data = WachU("ls " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
             If S_data = Nothing Then S_data = " "
             If S_data.Contains("No such file or directory") = False Then
-                SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
-                S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
+                SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
+                S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/lib/enigma2/python/Plugins/Extensions")
 
             Else
-                SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/usr/lib/enigma2/python/Plugins/Extensions")
-                S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/usr/lib/enigma2/python/Plugins/Extensions")
+                SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/lib/enigma2/python/Plugins/Extensions")
+                S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/lib/enigma2/python/Plugins/Extensions")
             End If
             For Each cia As String In FrmPlugin.LstPlugin.CheckedItems
                 ToolStripStatusLabel5.Text = "Copy Plugin " & cia & " ..."
                 Refresh()
-                Dim S_cmd As String = "cp -r " & S_image & s & "/usr/lib/enigma2/python/Plugins/Extensions/" & ShellQuote(cia) & " ."
+                Dim S_cmd As String = "cp -r " & ShellQuote(S_image) & s & "/usr/lib/enigma2/python/Plugins/Extensions/" & ShellQuote(cia) & " ."
                 SendCMD(S_cmd)
                 S_data = WachU(S_cmd)
             Next
@@ -192,16 +192,16 @@ Partial Public Class Frmmain
         If ChkBootp.Checked And (B_Flash = False Or B_E2flash = True) Then
             ToolStripStatusLabel5.Text = "Copy bootp.conf ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text))
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text))
-            SendCMD("cp " & S_image & "/bootp.conf .")
-            S_data = WachU("cp " & S_image & "/bootp.conf .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)))
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)))
+            SendCMD("cp " & ShellQuote(S_image) & "/bootp.conf .")
+            S_data = WachU("cp " & ShellQuote(S_image) & "/bootp.conf .")
             ToolStripStatusLabel5.Text = "Copy bootp2.conf ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text))
-            S_data = WachU("cd " & BA_dir & "/ba/" & Trim(ImageName.TextImage.Text))
-            SendCMD("cp " & S_image & "/bootp2.conf .")
-            S_data = WachU("cp " & S_image & "/bootp2.conf .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)))
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)))
+            SendCMD("cp " & ShellQuote(S_image) & "/bootp2.conf .")
+            S_data = WachU("cp " & ShellQuote(S_image) & "/bootp2.conf .")
         End If
         If ChkSkin.Checked And (B_Flash = False Or B_E2flash = True) Then
             SelSkin(S_image)

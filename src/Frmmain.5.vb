@@ -55,10 +55,10 @@ Partial Public Class Frmmain
         ' The same test is run on the box's own paths and sets the source prefix for the copy.
         SendCMD("ls /var/usr/local/share/enigma2/settings | wc -l")
         s2 = WachU("ls /var/usr/local/share/enigma2/settings | wc -l")
-        If s2 = vbLf + "1" Then
+        If s2 = vbLf + "1" Or s2 = "1" Then
             SendCMD("ls /etc/.usbimage | wc -l")
             s2 = WachU("ls /etc/.usbimage | wc -l")
-            If s2 = vbLf + "1" Then
+            If s2 = vbLf + "1" Or s2 = "1" Then
                 var = "/var"
             End If
         End If

@@ -142,10 +142,11 @@ Partial Public Class Frmmain
                 'this will store the file as bytes
                 Dim buffer As Byte() = New Byte(2048) {}
 
-                ' Starts at one chunk because the first read happens before the loop, and the loop
-                ' adds each following read. For a 5000-byte file the reads are 2048, 2048, 904, 0,
-                ' so totalread goes 2048, 4096, 5000, 5000.
-                Dim totalread As Long = 2048
+                ' Starts at what the first read gets (one chunk, or all of a smaller file) because
+                ' that read happens before the loop, and the loop adds each following read. For a
+                ' 5000-byte file the reads are 2048, 2048, 904, 0, so totalread goes 2048, 4096,
+                ' 5000, 5000.
+                Dim totalread As Long = Math.Min(2048, fin)
 
                 Dim fourkb As Integer = 2048
                 'to store the amount of bytes read each time
@@ -371,7 +372,7 @@ Partial Public Class Frmmain
                                 'this will store the file as bytes
                                 buffer = New Byte(2048) {}
 
-                                totalread = 2048
+                                totalread = Math.Min(2048, fin)
 
                                 fourkb = 2048
 
@@ -525,6 +526,9 @@ SyncAndReport:
                     MsgBox(heraustext & " Installed", MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
                 End If
 
+            Else
+                ' Nothing was chosen, so nothing was installed: no reboot at Finish.
+                shortprint = True
             End If
 ' Reached after a normal run, after cancelling the file dialog and after an abort in the device
 ' dialog.

@@ -161,8 +161,8 @@ Partial Public Class Frmmain
         End If
     End Sub
     Private Sub LstImages_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles LstImages.DragEnter
-        Dim index As Integer = LstUFS.FindStringExact(e.Data.GetData(DataFormats.Text).ToString, -1)
         If e.Data.GetDataPresent(DataFormats.Text) Then
+            Dim index As Integer = LstUFS.FindStringExact(e.Data.GetData(DataFormats.Text).ToString, -1)
             e.Effect = DragDropEffects.Move
         Else
             e.Effect = DragDropEffects.None
@@ -239,6 +239,12 @@ Partial Public Class Frmmain
                     CopyBootpconfForCurrentImageToolStripMenuItem.Enabled = True
                     CopyBootp2confToCurrentImageToolStripMenuItem.Enabled = True
                     EditBootpbootp2ToolStripMenuItem.Enabled = True
+                ElseIf LstImages.Items(LstImages.SelectedIndex) = ToolStripStatusLabel3.Text Then
+                    ' The running image is the target of these copies, not their source.
+                    CopySettingsToActiveImageToolStripMenuItem.Enabled = False
+                    CopyChannelsToCurrentImageToolStripMenuItem.Enabled = False
+                    CopyBootpconfForCurrentImageToolStripMenuItem.Enabled = False
+                    CopyBootp2confToCurrentImageToolStripMenuItem.Enabled = False
                 End If
                 If B_E2image Then
                     SaveSettingsToolStripMenuItem.Enabled = True
@@ -304,8 +310,8 @@ Partial Public Class Frmmain
         End If
     End Sub
     Private Sub LstUFS_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles LstUFS.DragEnter
-        Dim index As Integer = LstImages.FindStringExact(e.Data.GetData(DataFormats.Text).ToString, -1)
         If e.Data.GetDataPresent(DataFormats.Text) Then
+            Dim index As Integer = LstImages.FindStringExact(e.Data.GetData(DataFormats.Text).ToString, -1)
             e.Effect = DragDropEffects.Move
         Else
             e.Effect = DragDropEffects.None
@@ -319,8 +325,8 @@ Partial Public Class Frmmain
         LstUFS = (CType(sender, ListBox))
         B_drag1 = False
         Dim index As Integer = LstUFS.IndexFromPoint(location)
-        LstUFS.SelectedIndex = index
         If index = -1 Or index = 65535 Then Exit Sub
+        LstUFS.SelectedIndex = index
         If Control.MouseButtons = Windows.Forms.MouseButtons.Left Then
             If CmdConnect.Text = Lang(17) Then 'Disconnect
                 LstUFS.DoDragDrop(LstUFS.Items(index), DragDropEffects.Move)
@@ -484,7 +490,7 @@ Partial Public Class Frmmain
 
 #Region "Traduction"
     Sub Open_Langues()
-        Dim sFichSource As StreamReader
+        Dim sFichSource As StreamReader = Nothing
         Dim sNomFichier As String
         Dim sLign As String
         Dim i As Integer
@@ -563,6 +569,7 @@ Partial Public Class Frmmain
             Cmdinstall1p.Text = Lang(33)
 
         Catch ex As Exception
+            If sFichSource IsNot Nothing Then sFichSource.Close()
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "UFS9xx MultiPart Installer")
         End Try
     End Sub

@@ -54,9 +54,9 @@ Partial Public Class Frmmain
         localfile = SaveFileDialog1.FileName
         ' The tar command below archives ".", so the shell must be inside the image directory
         ' before it runs.
-        SendCMD("cd " + BA_dir + "/ba/" + t0)
+        SendCMD("cd " + BA_dir + "/ba/" + QuoteShellArg(t0))
 
-        Val = WachU("cd " + BA_dir + "/ba/" + t0)
+        Val = WachU("cd " + BA_dir + "/ba/" + QuoteShellArg(t0))
 
         ' This takes the text after the last path separator as the remote archive name. For
         ' "C:\b\img.tar.gz", InStrRev gives 5, i1 is 6, and Mid takes 15 - 6 + 1 = 10 chars,
@@ -204,6 +204,7 @@ Partial Public Class Frmmain
         Dim res As String
         Dim res1 As MsgBoxResult
         ' This expects an image to be selected in LstImages.
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         t0 = LstImages.Items(LstImages.SelectedIndex)
         ' The stop is needed only when the running image, or the E2 flash image, is the target.
         ' rcS is killed before enigma2. Signal 9 cannot be caught, so neither process runs its own
@@ -234,7 +235,7 @@ Partial Public Class Frmmain
 
         dia2 = varSettings(BA_dir + "/ba/" + t0)
 
-        dia1 = BA_dir + "/ba/" + t0 + dia2 + "/settings*"
+        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + dia2 + "/settings*"
         SendCMD("cp " + dia1 + " " + dia)
         res = WachU("cp " + dia1 + " " + dia)
 
@@ -267,6 +268,7 @@ Partial Public Class Frmmain
         Dim t0 As String
 
         ' This expects an image to be selected in LstImages.
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         t0 = LstImages.Items(LstImages.SelectedIndex)
 
         SaveFileDialog2.Filter = "All files (*.*)|*.*"
@@ -353,6 +355,7 @@ Partial Public Class Frmmain
         Dim res2 As String
         Dim res1 As MsgBoxResult
         ' This expects an image to be selected in LstImages.
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         t0 = LstImages.Items(LstImages.SelectedIndex)
 
         OpenFileDialog2.Filter = "All files (*.*)|*.*"
@@ -440,9 +443,10 @@ Partial Public Class Frmmain
         Dim buffer() As Byte = File.ReadAllBytes(OpenFileDialog2.FileName)
         Dim Request_stream As System.IO.Stream
         Request_stream = request.GetRequestStream
-        Request_stream.Write(buffer, 0, buffer.Length)
-        Request_stream.Close()
-        Request_stream.Dispose()
+        Using Request_stream
+            Request_stream.Write(buffer, 0, buffer.Length)
+            Request_stream.Close()
+        End Using
 
         ' As in the copy paths, sync is skipped only when both flags are True.
         If (B_E2flash = False Or B_bootimagselected = False) Then
@@ -480,6 +484,7 @@ Partial Public Class Frmmain
         Dim dia1 As String
         Dim dia2 As String
         ' This expects an image to be selected in LstImages.
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         t0 = LstImages.Items(LstImages.SelectedIndex)
         If B_bootimagselected = True Or B_E2flash = True Then
             res1 = MsgBox("You are about to copy the channels from " + t0 + " to the current image." + vbCrLf + "This will stop the Enigma2." + vbCrLf + vbCrLf + "Do you want to continue?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
@@ -518,7 +523,7 @@ Partial Public Class Frmmain
 
         ' The bouquets* pattern is expanded by the box's shell. Each matching file lands in the
         ' settings directory under its own name.
-        dia1 = BA_dir + "/ba/" + t0 + dia2 + "/bouquets*"
+        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + dia2 + "/bouquets*"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -529,7 +534,7 @@ Partial Public Class Frmmain
         ' lamedb, userbouquet* and satellites.xml are taken from the fixed
         ' /usr/local/share/enigma2 path of the source image, not from its varSettings result.
         dir = dia0 + "/lamedb"
-        dia1 = BA_dir + "/ba/" + t0 + "/usr/local/share/enigma2/lamedb"
+        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/usr/local/share/enigma2/lamedb"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -538,7 +543,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = dia0
-        dia1 = BA_dir + "/ba/" + t0 + "/usr/local/share/enigma2/userbouquet*"
+        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/usr/local/share/enigma2/userbouquet*"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -547,7 +552,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = dia0 + "/satellites.xml"
-        dia1 = BA_dir + "/ba/" + t0 + "/usr/local/share/enigma2/satellites.xml"
+        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/usr/local/share/enigma2/satellites.xml"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -556,7 +561,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = "/etc/tuxbox"
-        dia1 = BA_dir + "/ba/" + t0 + "/etc/tuxbox"
+        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/etc/tuxbox"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -565,7 +570,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = "/etc/tuxbox/satellites.xml"
-        dia1 = BA_dir + "/ba/" + t0 + "/etc/tuxbox/satellites.xml"
+        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/etc/tuxbox/satellites.xml"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)

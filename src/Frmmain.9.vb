@@ -17,8 +17,8 @@ Partial Public Class Frmmain
         Dim Fullfilename As String
         Dim blist As String
         Dim file As String
-        ' An image must be selected. A SelectedIndex of -1 makes Items.Item throw before any
-        ' dialog opens.
+        ' An image must be selected; with none, nothing happens.
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         file = LstImages.Items.Item(LstImages.SelectedIndex)
         FolderBrowserDialog1.Description = "Select directory to save Channels"
 
@@ -28,6 +28,7 @@ Partial Public Class Frmmain
         Dim folder As String
         Dim Srcfolder As String
         Dim Destfolder As String
+        Dim Tuxfolder As String = ""
         Dim UserName As String
         Dim Password As String
         Dim buffer As Byte()
@@ -49,10 +50,10 @@ Partial Public Class Frmmain
         ToolStripStatusLabel5.Text = "Save channels..."
         Me.Refresh()
         'Now lets go for the DISPLAY of the files
-        SendCMD("cd " & Srcfolder)
+        SendCMD("cd " & QuoteShellArg(Srcfolder))
         ' The ls commands below use relative names, so this cd has to run first in the same
         ' session.
-        blist = wachU("cd " & Srcfolder)
+        blist = wachU("cd " & QuoteShellArg(Srcfolder))
 
         'Get bouquets*
         SendCMD("ls bouquets*")
@@ -83,10 +84,11 @@ Partial Public Class Frmmain
         If file = "Flash" Then Srcfolder = "/etc/tuxbox/"
 
         'get satellites.xml
-        SendCMD("ls satellites.xml")
-        blist = wachU("ls satellites.xml")
+        SendCMD("ls " & QuoteShellArg(Srcfolder & "satellites.xml"))
+        blist = wachU("ls " & QuoteShellArg(Srcfolder & "satellites.xml"))
         If Not blist.Contains("No such file or directory") Then
             LstChannels.Items.Add("satellites.xml")
+            Tuxfolder = Srcfolder
         End If
 
 
@@ -116,11 +118,13 @@ Partial Public Class Frmmain
             ' "bouquets.tv" plus LF (length 12): n1 = 0, p = 11, so Mid(s, 1, 11) gives
             ' "bouquets.tv". With no "/" and no LF, the whole entry is kept.
             file = Mid(LstChannels.Items.Item(n), n1 + 1, p - n1)
-            ' Only the last list entry named satellites.xml is saved locally as
-            ' tuxboxsatellites.xml, so it cannot overwrite the earlier satellites.xml in the same
-            ' folder. The loader picks it out again by that prefix.
-            If n = LstChannels.Items.Count - 1 And file = "satellites.xml" Then
+            ' The last list entry named satellites.xml, when the tuxbox folder has one, comes from
+            ' that folder and is saved locally as tuxboxsatellites.xml, so it cannot overwrite the
+            ' earlier satellites.xml in the same folder. The loader picks it out again by that
+            ' prefix.
+            If n = LstChannels.Items.Count - 1 And file = "satellites.xml" And Tuxfolder <> "" Then
                 file = "tuxboxsatellites.xml"
+                Srcfolder = Tuxfolder
             End If
             ' "%2F" is an encoded leading slash, so the path starts at the receiver's root rather
             ' than the FTP login directory. The URL uses the full list entry, while the local name
@@ -180,6 +184,7 @@ Partial Public Class Frmmain
 
     Private Sub LoadChannelsFromDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadChannelsFromDiskToolStripMenuItem.Click
         Dim file As String
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         file = LstImages.Items.Item(LstImages.SelectedIndex)
         FolderBrowserDialog1.Description = "Select directory to load Channels"
         Dim Fullfilename As String
@@ -272,38 +277,39 @@ Partial Public Class Frmmain
             If (Fullfilename.StartsWith("tuxboxsatellites")) Then
                 Srcfolder = Destfolder1
                 Destfolder = folder & "/ba/" & file & var1 + "/etc/tuxbox/"
+                If file = "Flash" Then Destfolder = var1 + "/etc/tuxbox/"
                 Fullfilename = "satellites.xml"
                 Destfolder1 = ""
 
             Else
                 Destfolder = "/"
-                Debug.Print(Destfolder1 & Destfolder & Fullfilename)
-                Fullfilename = ("ftp://" + TxtIp.Text + ":21") + "/%2F" + Destfolder1 & Destfolder & Fullfilename
-                ftpRequest = CType(FtpWebRequest.Create(Fullfilename), FtpWebRequest)
+            End If
+            Debug.Print(Destfolder1 & Destfolder & Fullfilename)
+            Fullfilename = ("ftp://" + TxtIp.Text + ":21") + "/%2F" + Destfolder1 & Destfolder & Fullfilename
+            ftpRequest = CType(FtpWebRequest.Create(Fullfilename), FtpWebRequest)
 
-                UserName = "root"
-                Password = "<default-password>"
-                If TxtFuser.Text <> "" Then
-                    UserName = TxtFuser.Text
-                End If
-                If TxtFpassw.Text <> "" Then
-                    Password = TxtFpassw.Text
-                End If
-                ftpRequest.Credentials = New NetworkCredential(UserName, Password)
-                ftpRequest.UseBinary = True
-                ftpRequest.KeepAlive = False
-                ftpRequest.Method = WebRequestMethods.Ftp.UploadFile
-                Debug.Print(FolderBrowserDialog1.SelectedPath + "\" + item.Name)
-                ' Reads the whole local file into memory before opening the upload stream.
-                FileData = System.IO.File.ReadAllBytes(FolderBrowserDialog1.SelectedPath + "\" + item.Name)
+            UserName = "root"
+            Password = "<default-password>"
+            If TxtFuser.Text <> "" Then
+                UserName = TxtFuser.Text
+            End If
+            If TxtFpassw.Text <> "" Then
+                Password = TxtFpassw.Text
+            End If
+            ftpRequest.Credentials = New NetworkCredential(UserName, Password)
+            ftpRequest.UseBinary = True
+            ftpRequest.KeepAlive = False
+            ftpRequest.Method = WebRequestMethods.Ftp.UploadFile
+            Debug.Print(FolderBrowserDialog1.SelectedPath + "\" + item.Name)
+            ' Reads the whole local file into memory before opening the upload stream.
+            FileData = System.IO.File.ReadAllBytes(FolderBrowserDialog1.SelectedPath + "\" + item.Name)
 
-                s = ftpRequest.GetRequestStream()
+            s = ftpRequest.GetRequestStream()
+            Using s
                 s.Write(FileData, 0, FileData.Length)
                 ' Closing the request stream ends the upload of this file.
                 s.Close()
-                s.Dispose()
-
-            End If
+            End Using
 
 
             ' Restores the destination after each file, so the tuxbox branch's clearing of
@@ -344,6 +350,7 @@ Partial Public Class Frmmain
     ''' </summary>
     Private Sub CopyBootpconfForCurrentImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyBootpconfForCurrentImageToolStripMenuItem.Click
         Dim file As String
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         file = LstImages.Items.Item(LstImages.SelectedIndex)
         Dim destfile As String
         Dim Srcfile As String
@@ -373,8 +380,8 @@ Partial Public Class Frmmain
         Cursor.Current = Cursors.WaitCursor
         ToolStripStatusLabel5.Text = "Copy bootp.conf ..."
         Me.Refresh()
-        SendCMD("cp " & Srcfile & " " & destfile)
-        rString = wachU("cp " & Srcfile & " " & destfile)
+        SendCMD("cp " & QuoteShellArg(Srcfile) & " " & destfile)
+        rString = wachU("cp " & QuoteShellArg(Srcfile) & " " & destfile)
         If Not B_E2flash Or Not B_bootimagselected Then
             ToolStripStatusLabel5.Text = "Sync..."
             Me.Refresh()
@@ -403,6 +410,7 @@ Partial Public Class Frmmain
     ''' </summary>
     Private Sub SaveBootpconfToDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveBootpconfToDiskToolStripMenuItem.Click
         Dim file As String
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         file = LstImages.Items.Item(LstImages.SelectedIndex)
 
         Dim pathfilename As String
@@ -484,10 +492,12 @@ Partial Public Class Frmmain
     End Sub
 
     ''' <summary>
-    ''' Uploads a local file as the selected image's bootp.conf under its ba folder.
+    ''' Uploads a local file as the selected image's bootp.conf under its ba folder, or as
+    ''' /bootp.conf for "Flash".
     ''' </summary>
     Private Sub LoadBootpconfToDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadBootpconfToDiskToolStripMenuItem.Click
         Dim file As String
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         file = LstImages.Items.Item(LstImages.SelectedIndex)
         OpenFileDialog2.Filter = "All files (*.*)|*.*"
         OpenFileDialog2.FilterIndex = 1
@@ -525,9 +535,10 @@ Partial Public Class Frmmain
         End If
 
         Destfile = ""
-        ' The destination is always the image's own ba folder. The text entered for the file name
-        ' does not affect it.
+        ' The destination is the image's own ba folder, or for "Flash" the root-level file that
+        ' Save reads. The text entered for the file name does not affect it.
         Destfile = Folder & "/ba/" & file & "/bootp.conf"
+        If file = "Flash" Then Destfile = "/bootp.conf"
 
         Dim Fullfile As String
 
@@ -551,11 +562,11 @@ Partial Public Class Frmmain
         ftpRequest.Method = WebRequestMethods.Ftp.UploadFile
 
         Dim FileData() As Byte = System.IO.File.ReadAllBytes(OpenFileDialog2.FileName)
-        Dim s As Stream = ftpRequest.GetRequestStream()
+        Using s As Stream = ftpRequest.GetRequestStream()
 
-        s.Write(FileData, 0, FileData.Length)
-        s.Close()
-        s.Dispose()
+            s.Write(FileData, 0, FileData.Length)
+            s.Close()
+        End Using
         If Not B_E2flash Or Not B_bootimagselected Then
             ToolStripStatusLabel5.Text = "Sync..."
             Me.Refresh()
@@ -585,6 +596,7 @@ Partial Public Class Frmmain
     ''' </summary>
     Private Sub CopyBootp2confToCurrentImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyBootp2confToCurrentImageToolStripMenuItem.Click
         Dim file As String
+        If LstImages.SelectedIndex = -1 Then Exit Sub
         file = LstImages.Items.Item(LstImages.SelectedIndex)
         Dim destfile As String
         Dim Srcfile As String
@@ -612,8 +624,8 @@ Partial Public Class Frmmain
         Cursor.Current = Cursors.WaitCursor
         ToolStripStatusLabel5.Text = "Copy bootp2.conf ..."
         Me.Refresh()
-        SendCMD("cp " & Srcfile & " " & destfile)
-        rString = wachU("cp " & Srcfile & " " & destfile)
+        SendCMD("cp " & QuoteShellArg(Srcfile) & " " & destfile)
+        rString = wachU("cp " & QuoteShellArg(Srcfile) & " " & destfile)
         If Not B_E2flash Or Not B_bootimagselected Then
             ToolStripStatusLabel5.Text = "Sync..."
             Me.Refresh()

@@ -37,10 +37,11 @@ Module T3_Images
     End Sub
 
     Public Sub Test_C_install_single_part_answers_extract_questions()
-        Answer(PC & "/Mine.tar.gz", Name("Single"), DialogResult.No, DialogResult.OK)
+        Answer(PC & "/Mine.tar.gz", Name("Single (1p)"), DialogResult.No, DialogResult.OK)
         Window.Cmdinstall1p.PerformClick()
-        Check(Directory.Exists(Root & BA & "Single/var") And Not Read(BA & "Single/etc/network/interfaces").Contains("address"), "single part image")
-        Check(Seen.Last.Contains("Single installed"), String.Join("|", Seen))
+        Check(Directory.Exists(Root & BA & "Single_(1p)/var") And Not Read(BA & "Single_(1p)/etc/network/interfaces").Contains("address"), "single part image")
+        Check(Read(BA & "Single_(1p)/var/usr/local/share/enigma2/settings").Contains("of image E2img"), "settings in a name with brackets")
+        Check(Seen.Last.Contains("Single_(1p) installed"), String.Join("|", Seen))
     End Sub
 
     Public Sub Test_D_install_by_drag_and_missing_archive_reports_error()
@@ -49,6 +50,11 @@ Module T3_Images
         Raise("LstUFS_DragLeave", Window.LstUFS, EventArgs.Empty)
         Raise("LstImages_DragDrop", Window.LstImages, New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
         Check(Items(Window.LstImages).Contains("Dragged") And Directory.Exists(Root & BA & "Dragged"), "dragged install")
+        For Each list As ListBox In {Window.LstImages, Window.LstUFS}
+            Dim file As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {PC & "/Mine.tar.gz"}), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)
+            Raise(list.Name & "_DragEnter", list, file)
+            Check(file.Effect = DragDropEffects.None, "a file dragged over " & list.Name)
+        Next
         File.Delete(Root & "/media/sda1/UFS_Images/E2-test.tar.gz")
         Answer(Name("Lost"), DialogResult.OK)
         Window.InstallToolStripMenuItem.PerformClick()
@@ -82,10 +88,10 @@ Module T3_Images
     End Sub
 
     Public Sub Test_H_delete_image()
-        Right_click("Single")
+        Right_click("Single_(1p)")
         Answer(DialogResult.Yes, DialogResult.OK)
         Window.DeleteImageToolStripMenuItem.PerformClick()
-        Check(Not Directory.Exists(Root & BA & "Single") And Not Items(Window.LstImages).Contains("Single"), "image left")
+        Check(Not Directory.Exists(Root & BA & "Single_(1p)") And Not Items(Window.LstImages).Contains("Single"), "image left")
     End Sub
 
     Public Sub Test_I_clone_image()

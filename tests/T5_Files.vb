@@ -7,20 +7,27 @@ Module T5_Files
 
     ' Selects the image and enables its menus, as a right click on it does (for an image that is
     ' not the running one).
-    Private Sub Pick(ByVal image As String)
+    Private Function Pick(ByVal image As String) As IEnumerable(Of ToolStripItem)
         Window.LstImages.SelectedItem = image
+        Dim items As New List(Of ToolStripItem)
         For Each menu As ToolStripMenuItem In {Window.SettingsToolStripMenuItem, Window.ChannelsToolStripMenuItem, Window.BootpconfToolStripMenuItem, Window.Bootp2confToolStripMenuItem}
             For Each item As ToolStripItem In menu.DropDownItems
                 item.Enabled = True
+                items.Add(item)
             Next
         Next
-    End Sub
+        Return items
+    End Function
 
     Public Sub Test_A_settings_copy_save_load()
         Start("ufs910", "ba")
         Connect()
         If Directory.Exists(PC) Then Directory.Delete(PC, True)
         Directory.CreateDirectory(PC)
+        For Each item As ToolStripItem In Pick(Nothing)
+            item.PerformClick()
+        Next
+        Check(Seen.Count = 0, "a menu item with no image selected: " & String.Join("|", Seen))
         Pick("Plainimg")
         Answer(DialogResult.OK)
         Window.CopySettingsToActiveImageToolStripMenuItem.PerformClick()
@@ -52,8 +59,9 @@ Module T5_Files
         Pick("Plainimg")
         Answer(DialogResult.OK, DialogResult.OK)
         Window.SaveChannelsToolStripMenuItem.PerformClick()
-        Check(File.ReadAllText(PC & "/lamedb").Contains("image Plainimg") And File.Exists(PC & "/userbouquet.favourites.tv") And File.Exists(PC & "/tuxboxsatellites.xml"), "saved")
+        Check(File.ReadAllText(PC & "/lamedb").Contains("image Plainimg") And File.Exists(PC & "/userbouquet.favourites.tv") And File.ReadAllText(PC & "/tuxboxsatellites.xml").Contains("/etc/tuxbox"), "saved")
         File.WriteAllText(PC & "/bouquets.tv", "bouquets from the PC")
+        File.WriteAllText(PC & "/tuxboxsatellites.xml", "satellites from the PC")
         For Each image As String In {"E2img", "Plainimg"}
             Pick(image)
             Answer(DialogResult.OK, DialogResult.OK)
@@ -61,6 +69,7 @@ Module T5_Files
         Next
         Check(Read(BA & "E2img" & E2 & "bouquets.tv") = "bouquets from the PC" And Read(BA & "Plainimg/usr/local/share/enigma2/bouquets.tv") = "bouquets from the PC", "loaded")
         Check(Read(BA & "Plainimg/bouquets.tv") = "(missing)", "loaded beside the image")
+        Check(Read(BA & "E2img/var/etc/tuxbox/satellites.xml") = "satellites from the PC" And Read(BA & "Plainimg/etc/tuxbox/satellites.xml") = "satellites from the PC", "tuxbox satellites loaded")
     End Sub
 
     Public Sub Test_C_bootp_and_bootp2_copy_save_load_and_missing()
@@ -87,6 +96,10 @@ Module T5_Files
             Answer(DialogResult.OK)
             m(0).PerformClick()
             Check(Seen.Last.Contains("does not exist") And Read("/" & conf).Contains("image Plainimg"), conf & " missing: " & Seen.Last)
+            Pick("Flash")
+            Answer(PC & "/" & conf, DialogResult.OK)
+            m(2).PerformClick()
+            Check(Read("/" & conf) = conf & " from the PC", conf & " loaded to Flash")
         Next
     End Sub
 
