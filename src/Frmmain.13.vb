@@ -100,8 +100,9 @@ Partial Public Class Frmmain
     ''' running system.
     ''' </summary>
     Public Function var(ByVal root As String) As String
-        SendCMD("ls " & QuoteShellArg(root) & "/var/usr/local/share/enigma2/settings " & QuoteShellArg(root) & "/etc/.usbimage 2>/dev/null | wc -l")
-        If WachU("ls " & QuoteShellArg(root) & "/var/usr/local/share/enigma2/settings " & QuoteShellArg(root) & "/etc/.usbimage 2>/dev/null | wc -l") = "2" Then Return "/var"
+        Dim S_root As String = QuoteShellArg(root)
+        SendCMD("ls " & S_root & "/var/usr/local/share/enigma2/settings " & S_root & "/etc/.usbimage 2>/dev/null | wc -l")
+        If WachU("ls " & S_root & "/var/usr/local/share/enigma2/settings " & S_root & "/etc/.usbimage 2>/dev/null | wc -l") = "2" Then Return "/var"
         Return ""
     End Function
 
@@ -116,8 +117,9 @@ Partial Public Class Frmmain
     ''' Removes the channel lists (bouquets, userbouquets, lamedb) from folder before new ones come.
     ''' </summary>
     Public Sub Clean_channels(ByVal folder As String)
-        SendCMD("rm -f " & QuoteShellArg(folder) & "/bouquets.* " & QuoteShellArg(folder) & "/userbouquet.* " & QuoteShellArg(folder) & "/lamedb")
-        WachU("rm -f " & QuoteShellArg(folder) & "/bouquets.* " & QuoteShellArg(folder) & "/userbouquet.* " & QuoteShellArg(folder) & "/lamedb")
+        Dim S_folder As String = QuoteShellArg(folder)
+        SendCMD("rm -f " & S_folder & "/bouquets.* " & S_folder & "/userbouquet.* " & S_folder & "/lamedb")
+        WachU("rm -f " & S_folder & "/bouquets.* " & S_folder & "/userbouquet.* " & S_folder & "/lamedb")
     End Sub
 
     ''' <summary>
