@@ -34,10 +34,10 @@ Public Class FrmBootp
         S_folder = Frmmain.BA_dir & "/ba/" & S_image
         If S_image = "Flash" Then S_folder = ""
         Text = "bootp.conf / bootp2.conf of " & S_image
-        Frmmain.SendCMD("cat " & Frmmain.QuoteShellArg(S_folder) & "/bootp.conf 2>/dev/null")
-        TxtBootp.Text = Frmmain.WachU("cat " & Frmmain.QuoteShellArg(S_folder) & "/bootp.conf 2>/dev/null").Replace(vbLf, vbCrLf)
-        Frmmain.SendCMD("cat " & Frmmain.QuoteShellArg(S_folder) & "/bootp2.conf 2>/dev/null")
-        TxtBootp2.Text = Frmmain.WachU("cat " & Frmmain.QuoteShellArg(S_folder) & "/bootp2.conf 2>/dev/null").Replace(vbLf, vbCrLf)
+        Frmmain.SendCMD("cat " & Frmmain.ShellQuote(S_folder) & "/bootp.conf 2>/dev/null")
+        TxtBootp.Text = Frmmain.WachU("cat " & Frmmain.ShellQuote(S_folder) & "/bootp.conf 2>/dev/null").Replace(vbLf, vbCrLf)
+        Frmmain.SendCMD("cat " & Frmmain.ShellQuote(S_folder) & "/bootp2.conf 2>/dev/null")
+        TxtBootp2.Text = Frmmain.WachU("cat " & Frmmain.ShellQuote(S_folder) & "/bootp2.conf 2>/dev/null").Replace(vbLf, vbCrLf)
     End Sub
 
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
@@ -56,7 +56,7 @@ Public Class FrmBootp
     ''' Asks the box whether the file at path (a box path) exists.
     ''' </summary>
     Public Function File_exists(ByVal path As String) As Boolean
-        Frmmain.SendCMD("ls " & Frmmain.QuoteShellArg(path) & " 2>/dev/null | wc -l")
-        Return Frmmain.WachU("ls " & Frmmain.QuoteShellArg(path) & " 2>/dev/null | wc -l") = "1"
+        Frmmain.SendCMD("ls " & Frmmain.ShellQuote(path) & " 2>/dev/null | wc -l")
+        Return Frmmain.WachU("ls " & Frmmain.ShellQuote(path) & " 2>/dev/null | wc -l") = "1"
     End Function
 End Class

@@ -54,9 +54,9 @@ Partial Public Class Frmmain
         localfile = SaveFileDialog1.FileName
         ' The tar command below archives ".", so the shell must be inside the image directory
         ' before it runs.
-        SendCMD("cd " + BA_dir + "/ba/" + QuoteShellArg(t0))
+        SendCMD("cd " + BA_dir + "/ba/" + ShellQuote(t0))
 
-        Val = WachU("cd " + BA_dir + "/ba/" + QuoteShellArg(t0))
+        Val = WachU("cd " + BA_dir + "/ba/" + ShellQuote(t0))
 
         ' This takes the text after the last path separator as the remote archive name. For
         ' "C:\b\img.tar.gz", InStrRev gives 5, i1 is 6, and Mid takes 15 - 6 + 1 = 10 chars,
@@ -235,7 +235,7 @@ Partial Public Class Frmmain
 
         dia2 = varSettings(BA_dir + "/ba/" + t0)
 
-        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + dia2 + "/settings*"
+        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + dia2 + "/settings*"
         SendCMD("cp " + dia1 + " " + dia)
         res = WachU("cp " + dia1 + " " + dia)
 
@@ -523,7 +523,7 @@ Partial Public Class Frmmain
 
         ' The bouquets* pattern is expanded by the box's shell. Each matching file lands in the
         ' settings directory under its own name.
-        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + dia2 + "/bouquets*"
+        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + dia2 + "/bouquets*"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -534,7 +534,7 @@ Partial Public Class Frmmain
         ' lamedb, userbouquet* and satellites.xml are taken from the fixed
         ' /usr/local/share/enigma2 path of the source image, not from its varSettings result.
         dir = dia0 + "/lamedb"
-        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/usr/local/share/enigma2/lamedb"
+        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/usr/local/share/enigma2/lamedb"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -543,7 +543,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = dia0
-        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/usr/local/share/enigma2/userbouquet*"
+        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/usr/local/share/enigma2/userbouquet*"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -552,7 +552,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = dia0 + "/satellites.xml"
-        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/usr/local/share/enigma2/satellites.xml"
+        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/usr/local/share/enigma2/satellites.xml"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -561,7 +561,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = "/etc/tuxbox"
-        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/etc/tuxbox"
+        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/etc/tuxbox"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -570,7 +570,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = "/etc/tuxbox/satellites.xml"
-        dia1 = BA_dir + "/ba/" + QuoteShellArg(t0) + "/etc/tuxbox/satellites.xml"
+        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/etc/tuxbox/satellites.xml"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)

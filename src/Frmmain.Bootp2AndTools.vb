@@ -277,7 +277,7 @@ Partial Public Class Frmmain
 
         ToolStripStatusLabel5.Text = "Please wait, copy image " & Trim(ImageName.TextImage.Text)
         '                  MKDIR BA DIRECTORY
-        SendM = "mkdir " & QuoteShellArg(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text))
+        SendM = "mkdir " & ShellQuote(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text))
 
         SendCMD(SendM)
         recv = WachU(SendM)
@@ -286,9 +286,9 @@ Partial Public Class Frmmain
         If checker = "Flash" Then
             ' Flash has no folder under ba, so the whole root filesystem is copied into the new
             ' folder.
-            SendM = "cp -r /* " & QuoteShellArg(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/")
+            SendM = "cp -r /* " & ShellQuote(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/")
         Else
-            SendM = "cp -r " & QuoteShellArg(BA_dir & "/ba/" & checker) & "/* " & QuoteShellArg(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/")
+            SendM = "cp -r " & ShellQuote(BA_dir & "/ba/" & checker) & "/* " & ShellQuote(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/")
         End If
 
         SendCMD(SendM)

@@ -100,7 +100,7 @@ Partial Public Class Frmmain
     ''' running system.
     ''' </summary>
     Public Function var(ByVal root As String) As String
-        Dim S_root As String = QuoteShellArg(root)
+        Dim S_root As String = ShellQuote(root)
         SendCMD("ls " & S_root & "/var/usr/local/share/enigma2/settings " & S_root & "/etc/.usbimage 2>/dev/null | wc -l")
         If WachU("ls " & S_root & "/var/usr/local/share/enigma2/settings " & S_root & "/etc/.usbimage 2>/dev/null | wc -l") = "2" Then Return "/var"
         Return ""
@@ -117,7 +117,7 @@ Partial Public Class Frmmain
     ''' Removes the channel lists (bouquets, userbouquets, lamedb) from folder before new ones come.
     ''' </summary>
     Public Sub Clean_channels(ByVal folder As String)
-        Dim S_folder As String = QuoteShellArg(folder)
+        Dim S_folder As String = ShellQuote(folder)
         SendCMD("rm -f " & S_folder & "/bouquets.* " & S_folder & "/userbouquet.* " & S_folder & "/lamedb")
         WachU("rm -f " & S_folder & "/bouquets.* " & S_folder & "/userbouquet.* " & S_folder & "/lamedb")
     End Sub

@@ -50,10 +50,10 @@ Partial Public Class Frmmain
         ToolStripStatusLabel5.Text = "Save channels..."
         Me.Refresh()
         'Now lets go for the DISPLAY of the files
-        SendCMD("cd " & QuoteShellArg(Srcfolder))
+        SendCMD("cd " & ShellQuote(Srcfolder))
         ' The ls commands below use relative names, so this cd has to run first in the same
         ' session.
-        blist = wachU("cd " & QuoteShellArg(Srcfolder))
+        blist = wachU("cd " & ShellQuote(Srcfolder))
 
         'Get bouquets*
         SendCMD("ls bouquets*")
@@ -84,8 +84,8 @@ Partial Public Class Frmmain
         If file = "Flash" Then Srcfolder = "/etc/tuxbox/"
 
         'get satellites.xml
-        SendCMD("ls " & QuoteShellArg(Srcfolder & "satellites.xml"))
-        blist = wachU("ls " & QuoteShellArg(Srcfolder & "satellites.xml"))
+        SendCMD("ls " & ShellQuote(Srcfolder & "satellites.xml"))
+        blist = wachU("ls " & ShellQuote(Srcfolder & "satellites.xml"))
         If Not blist.Contains("No such file or directory") Then
             LstChannels.Items.Add("satellites.xml")
             Tuxfolder = Srcfolder
@@ -380,8 +380,8 @@ Partial Public Class Frmmain
         Cursor.Current = Cursors.WaitCursor
         ToolStripStatusLabel5.Text = "Copy bootp.conf ..."
         Me.Refresh()
-        SendCMD("cp " & QuoteShellArg(Srcfile) & " " & destfile)
-        rString = wachU("cp " & QuoteShellArg(Srcfile) & " " & destfile)
+        SendCMD("cp " & ShellQuote(Srcfile) & " " & destfile)
+        rString = wachU("cp " & ShellQuote(Srcfile) & " " & destfile)
         If Not B_E2flash Or Not B_bootimagselected Then
             ToolStripStatusLabel5.Text = "Sync..."
             Me.Refresh()
@@ -624,8 +624,8 @@ Partial Public Class Frmmain
         Cursor.Current = Cursors.WaitCursor
         ToolStripStatusLabel5.Text = "Copy bootp2.conf ..."
         Me.Refresh()
-        SendCMD("cp " & QuoteShellArg(Srcfile) & " " & destfile)
-        rString = wachU("cp " & QuoteShellArg(Srcfile) & " " & destfile)
+        SendCMD("cp " & ShellQuote(Srcfile) & " " & destfile)
+        rString = wachU("cp " & ShellQuote(Srcfile) & " " & destfile)
         If Not B_E2flash Or Not B_bootimagselected Then
             ToolStripStatusLabel5.Text = "Sync..."
             Me.Refresh()

@@ -25,8 +25,8 @@ Partial Public Class Frmmain
         ' is followed by a wait for the same text to keep replies paired with commands.
         SendCMD("cd " & BA_dir)
         Result = WachU("cd " & BA_dir)
-        SendCMD("./ba.sh delete " & QuoteArg(img))
-        Result = WachU("./ba.sh delete " & QuoteArg(img))
+        SendCMD("./ba.sh delete " & ShellQuote(img))
+        Result = WachU("./ba.sh delete " & ShellQuote(img))
         System.Threading.Thread.Sleep(3000)
         Refresh_ImageList()
         Cursor.Current = Cursors.Default
@@ -56,8 +56,8 @@ Partial Public Class Frmmain
         Cursor.Current = Cursors.WaitCursor
 
         ' Only the file name is quoted. BA goes into the command line unquoted.
-        SendCMD("rm " & BA & "/UFS_Images/" & QuoteArg(img))
-        Result = WachU("rm " & BA & "/UFS_Images/" & QuoteArg(img))
+        SendCMD("rm " & BA & "/UFS_Images/" & ShellQuote(img))
+        Result = WachU("rm " & BA & "/UFS_Images/" & ShellQuote(img))
         System.Threading.Thread.Sleep(3000)
         Refresh_UFS()
         LstUFS.Refresh()
@@ -129,7 +129,7 @@ Partial Public Class Frmmain
         ' Set before the list is refreshed, so DrawItem paints this entry blue.
         I_boot = LstImages.SelectedIndex
         ToolStripStatusLabel5.Text = "Set " & img & " as Boot Image"
-        CMD = "echo " & QuoteArg(img) & " > .baboot"
+        CMD = "echo " & ShellQuote(img) & " > .baboot"
 
         Cursor.Current = Cursors.WaitCursor
         SendCMD("cd " & BA_dir)
@@ -417,8 +417,8 @@ Partial Public Class Frmmain
 
             SendCMD("cd " & baDIR)
             Result = WachU("cd " & baDIR)
-            SendCMD("mv " & QuoteArg(old_Name) & " " & QuoteArg(Trim(ImageName.TextImage.Text)))
-            Result = WachU("mv " & QuoteArg(old_Name) & " " & QuoteArg(Trim(ImageName.TextImage.Text)))
+            SendCMD("mv " & ShellQuote(old_Name) & " " & ShellQuote(Trim(ImageName.TextImage.Text)))
+            Result = WachU("mv " & ShellQuote(old_Name) & " " & ShellQuote(Trim(ImageName.TextImage.Text)))
             ' Comparing a String with Nothing in VB also matches an empty string. Only a reply
             ' with text from mv is treated as an error and shown as-is.
             If Result <> Nothing Then
@@ -431,7 +431,7 @@ Partial Public Class Frmmain
                 ' .baboot are updated so they keep naming an existing image.
                 If ToolStripStatusLabel3.Text = old_Name Then
                     ToolStripStatusLabel3.Text = (Trim(ImageName.TextImage.Text))
-                    Dim CMD As String = "echo " & QuoteArg(ToolStripStatusLabel3.Text) & " > .baboot"
+                    Dim CMD As String = "echo " & ShellQuote(ToolStripStatusLabel3.Text) & " > .baboot"
 
                     SendCMD("cd " & BA_dir)
                     Result = WachU("cd " & BA_dir)
@@ -449,15 +449,6 @@ Partial Public Class Frmmain
         Cursor.Current = Cursors.Default
         Buttons(True)
     End Sub
-
-    ''' <summary>
-    ''' Wraps the value in single quotes for the box's shell and turns each embedded quote into '\''
-    ''' (close, escaped quote, reopen). For example, it's becomes 'it'\''s', which the shell reads
-    ''' as one argument.
-    ''' </summary>
-    Private Function QuoteArg(ByVal value As String) As String
-        Return "'" & Replace(value, "'", "'\''") & "'"
-    End Function
 
     Public Function File_Exists(ByVal Path As String) As Boolean
         Dim Fichier As New FileInfo(Path)

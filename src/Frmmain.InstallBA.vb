@@ -593,7 +593,7 @@ Finish:
     ''' (close, escaped quote, reopen), e.g. it's gives 'it'\''s'. Nothing gives '', an empty
     ''' argument.
     ''' </summary>
-    Private Function ShellQuote(ByVal value As String) As String
+    Friend Shared Function ShellQuote(ByVal value As String) As String
         If value Is Nothing Then
             Return "''"
         End If

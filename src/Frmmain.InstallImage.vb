@@ -47,8 +47,8 @@ Partial Public Class Frmmain
         buffer = WachU("cd " & BA_dir)
 
         If Not B_1p Then
-            SendCMD("./ba.sh e2ba_extract " & QuoteShellArg(images) & " " & QuoteShellArg(Trim$(ImageName.TextImage.Text)))
-            buffer = WachE("./ba.sh e2ba_extract " & QuoteShellArg(images) & " " & QuoteShellArg(Trim$(ImageName.TextImage.Text)))
+            SendCMD("./ba.sh e2ba_extract " & ShellQuote(images) & " " & ShellQuote(Trim$(ImageName.TextImage.Text)))
+            buffer = WachE("./ba.sh e2ba_extract " & ShellQuote(images) & " " & ShellQuote(Trim$(ImageName.TextImage.Text)))
             Cursor.Current = Cursors.WaitCursor
 
             ' The gateway is sent only if asked for after the IP-address answer.
@@ -63,8 +63,8 @@ Partial Public Class Frmmain
                 End If
             End If
         Else
-            SendCMD("./ba.sh extract " & QuoteShellArg(images) & " " & QuoteShellArg(Trim$(ImageName.TextImage.Text)))
-            buffer = WachC("./ba.sh extract " & QuoteShellArg(images) & " " & QuoteShellArg(Trim$(ImageName.TextImage.Text)))
+            SendCMD("./ba.sh extract " & ShellQuote(images) & " " & ShellQuote(Trim$(ImageName.TextImage.Text)))
+            buffer = WachC("./ba.sh extract " & ShellQuote(images) & " " & ShellQuote(Trim$(ImageName.TextImage.Text)))
             Cursor.Current = Cursors.WaitCursor
             If buffer.Contains("continue? (y/n)") Then
                 SendCMD("y")
@@ -129,14 +129,4 @@ fo:
         B_1p = False
         Buttons(True)
     End Sub
-
-    ''' <summary>
-    ''' Wraps the value in single quotes so the remote shell takes it as one literal word. Each
-    ''' embedded ' becomes '\'' (close, escaped quote, reopen), so it's turns into 'it'\''s'.
-    ''' Nothing gives ''.
-    ''' </summary>
-    Friend Shared Function QuoteShellArg(ByVal value As String) As String
-        If value Is Nothing Then value = ""
-        Return "'" & value.Replace("'", "'\''") & "'"
-    End Function
 End Class
