@@ -314,7 +314,6 @@ Partial Public Class Frmmain
         ' With KeepAlive off, the control connection is closed after this single download.
         request.KeepAlive = False
 
-        request.UseBinary = True
         request.Method = WebRequestMethods.Ftp.DownloadFile
 
         ' This is a 20000 ms (20 s) limit on GetResponse.
@@ -475,7 +474,6 @@ Partial Public Class Frmmain
     End Sub
 
     Private Sub CopyChannelsToCurrentImageToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CopyChannelsToCurrentImageToolStripMenuItem.Click
-        Dim t1 As String
         Dim t0 As String
         Dim res As String
         Dim res1 As MsgBoxResult

@@ -53,7 +53,6 @@ Partial Public Class Frmmain
         request.Credentials = New NetworkCredential(ftpuser, ftppass)
         request.UseBinary = True
         request.KeepAlive = False
-        request.UseBinary = True
         request.Method = WebRequestMethods.Ftp.DownloadFile
         request.Timeout = 20000
 
@@ -84,7 +83,7 @@ Partial Public Class Frmmain
         request = Nothing
 
         ToolStripStatusLabel5.Text = ""
-        MsgBox("bootp2.conf saved to:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & SaveFileDialog2.FileName, MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
+        MsgBox("bootp2.conf saved to:" & vbCrLf & vbCrLf & SaveFileDialog2.FileName, MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
     End Sub
 
     Private Sub LoadBootp2confToDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadBootp2confToDiskToolStripMenuItem.Click

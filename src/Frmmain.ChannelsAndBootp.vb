@@ -23,7 +23,6 @@ Partial Public Class Frmmain
         FolderBrowserDialog1.Description = "Select directory to save Channels"
 
         Dim ftpRequest As FtpWebRequest
-        Dim rString As String
         Dim n, n1 As Integer
         Dim folder As String
         Dim Srcfolder As String
@@ -147,7 +146,6 @@ Partial Public Class Frmmain
             ftpRequest.UseBinary = True
             ' Each file gets its own FTP control connection, closed after the transfer.
             ftpRequest.KeepAlive = False
-            ftpRequest.UseBinary = True
             ftpRequest.Method = WebRequestMethods.Ftp.DownloadFile
             ' 20000 ms = 20 s. A timeout or FTP error throws out of the loop, and files already
             ' written stay in the folder.
@@ -223,7 +221,6 @@ Partial Public Class Frmmain
         End If
 
         Dim ftpRequest As FtpWebRequest
-        Dim n, n1 As Integer
         Dim folder As String
         Dim Srcfolder As String
         Dim Destfolder1, Destfolder As String
@@ -461,7 +458,6 @@ Partial Public Class Frmmain
         ftpRequest.Credentials = New NetworkCredential(UserName, Password)
         ftpRequest.UseBinary = True
         ftpRequest.KeepAlive = False
-        ftpRequest.UseBinary = True
         ftpRequest.Method = WebRequestMethods.Ftp.DownloadFile
         ftpRequest.Timeout = 20000
 

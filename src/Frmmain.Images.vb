@@ -8,7 +8,7 @@ Partial Public Class Frmmain
         Dim rep As MsgBoxResult
         Dim Result As String
         Buttons(False)
-        Dim img As String = CType(LstImages.Items(LstImages.SelectedIndex), String)
+        Dim img As String = LstImages.Items(LstImages.SelectedIndex)
 
         rep = MsgBox("Delete " & img & vbCrLf & "Are you sure?", MsgBoxStyle.Critical Or vbYesNo Or MsgBoxStyle.Question, "UFS9xx MultiPart Installer")
 
@@ -42,7 +42,7 @@ Partial Public Class Frmmain
         Dim rep As MsgBoxResult
         Dim Result As String
         Buttons(False)
-        Dim img As String = CType(LstUFS.Items(LstUFS.SelectedIndex), String)
+        Dim img As String = LstUFS.Items(LstUFS.SelectedIndex)
 
         rep = MsgBox("Delete " & img & vbCrLf & "Are you sure?", MsgBoxStyle.Critical Or vbYesNo Or MsgBoxStyle.Question, "UFS9xx MultiPart Installer")
 
@@ -125,7 +125,7 @@ Partial Public Class Frmmain
         Buttons(False)
         Dim CMD As String
         Dim Result As String
-        Dim img As String = CType(LstImages.Items(LstImages.SelectedIndex), String)
+        Dim img As String = LstImages.Items(LstImages.SelectedIndex)
         ' Set before the list is refreshed, so DrawItem paints this entry blue.
         I_boot = LstImages.SelectedIndex
         ToolStripStatusLabel5.Text = "Set " & img & " as Boot Image"
@@ -162,7 +162,6 @@ Partial Public Class Frmmain
     End Sub
     Private Sub LstImages_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles LstImages.DragEnter
         If e.Data.GetDataPresent(DataFormats.Text) Then
-            Dim index As Integer = LstUFS.FindStringExact(e.Data.GetData(DataFormats.Text).ToString, -1)
             e.Effect = DragDropEffects.Move
         Else
             e.Effect = DragDropEffects.None
@@ -187,9 +186,8 @@ Partial Public Class Frmmain
     Private Sub LstImages_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LstImages.MouseDown
         Dim location As Point = New Point(e.X, e.Y)
         B_drag = False
-        LstImages = (CType(sender, ListBox))
         Dim index As Integer = LstImages.IndexFromPoint(location)
-        ' IndexFromPoint returns 65535 (ListBox.NoMatches) when the point is below the last item.
+        ' IndexFromPoint can return 65535 instead of -1 when the point is below the last item.
         If index = -1 Or index = 65535 Then Exit Sub
         If index < LstImages.Items.Count Then LstImages.SelectedIndex = index
 
@@ -311,7 +309,6 @@ Partial Public Class Frmmain
     End Sub
     Private Sub LstUFS_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles LstUFS.DragEnter
         If e.Data.GetDataPresent(DataFormats.Text) Then
-            Dim index As Integer = LstImages.FindStringExact(e.Data.GetData(DataFormats.Text).ToString, -1)
             e.Effect = DragDropEffects.Move
         Else
             e.Effect = DragDropEffects.None
@@ -322,7 +319,6 @@ Partial Public Class Frmmain
     End Sub
     Private Sub LstUFS_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LstUFS.MouseDown
         Dim location As Point = New Point(e.X, e.Y)
-        LstUFS = (CType(sender, ListBox))
         B_drag1 = False
         Dim index As Integer = LstUFS.IndexFromPoint(location)
         If index = -1 Or index = 65535 Then Exit Sub
@@ -338,7 +334,6 @@ Partial Public Class Frmmain
     Private Sub CmdReboot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdReboot.Click
 
         Dim cmd As String
-        Dim result As String
         ' While Timer1 runs, a reboot is already in progress, so repeat clicks are ignored.
         If Timer1.Enabled Then Exit Sub
         CmdReboot.Enabled = False

@@ -8,7 +8,7 @@ Partial Public Class Frmmain
     ''' </summary>
     Public Sub CmdInstalBA_Click(sender As Object, e As EventArgs) Handles CmdInstalBA.Click
         Dim BoxType As String
-        Dim dl As New DialogResult
+        Dim dl As DialogResult
         Dim flashdir As String
         Dim S As String
         Dim NeedBAVERSION As String
@@ -28,9 +28,6 @@ Partial Public Class Frmmain
         Buttons(False)
         If B_ufs922 = True Then
             BoxType = "UFS922"
-            If B_E2flash Then
-
-            End If
         ElseIf B_tf7700 = True Then
             BoxType = "TF7700"
         Else
@@ -247,7 +244,7 @@ Partial Public Class Frmmain
 
                                     Frmdevice.LstDev.Items.Clear()
 
-                                    ItemArray = S.ToString.Split(vbLf)
+                                    ItemArray = S.Split(vbLf)
 
                                     For t = 0 To ItemArray.Length - 1
                                         ' Keeps lines that start with a digit (between "/" and ":"

@@ -115,8 +115,7 @@ Partial Public Class Frmmain
             Dim xe As MsgBoxResult = MsgBox(
                                     "Do you want to set " & Trim(ImageName.TextImage.Text) & " as boot image?",
                                     MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
-            ' 6 is MsgBoxResult.Yes.
-            If xe = 6 Then SetasBootimage(Trim(ImageName.TextImage.Text))
+            If xe = MsgBoxResult.Yes Then SetasBootimage(Trim(ImageName.TextImage.Text))
         End If
         MsgBox("Image " & Trim(ImageName.TextImage.Text) & " installed", MsgBoxStyle.Information,
             "UFS9xx MultiPart Installer")

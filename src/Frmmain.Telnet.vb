@@ -171,7 +171,7 @@ Partial Public Class Frmmain
         Timer2.Enabled = False
         B_end = True
         If Not B_ask Then S_out = S_out.Substring(0, Math.Max(0, S_out.LastIndexOf(vbLf)))
-        Return S_out.Trim(Chr(10))
+        Return S_out.Trim(vbLf)
     End Function
 
     ''' <summary>
