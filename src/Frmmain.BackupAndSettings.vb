@@ -10,9 +10,9 @@ Partial Public Class Frmmain
 
     Private Sub BackupImageToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles BackupImageToolStripMenuItem.Click
         Dim localfile As String
+        Dim tarcmd As String
         Dim tarfile As String
-        Dim tafile As String
-        Dim Val As String
+        Dim reply As String
         Dim i1 As Integer
         Dim t0 As String
         Dim t1 As Date
@@ -56,15 +56,15 @@ Partial Public Class Frmmain
         ' before it runs.
         SendCMD("cd " + BA_dir + "/ba/" + ShellQuote(t0))
 
-        Val = WachU("cd " + BA_dir + "/ba/" + ShellQuote(t0))
+        reply = WachU("cd " + BA_dir + "/ba/" + ShellQuote(t0))
 
         ' This takes the text after the last path separator as the remote archive name. For
         ' "C:\b\img.tar.gz", InStrRev gives 5, i1 is 6, and Mid takes 15 - 6 + 1 = 10 chars,
         ' "img.tar.gz". With no separator, i1 is 1 and the whole string is used.
         i1 = InStrRev(localfile, Path.DirectorySeparatorChar) + 1
-        tafile = Trim(Mid(localfile, i1, Len(localfile) - i1 + 1))
+        tarfile = Trim(Mid(localfile, i1, Len(localfile) - i1 + 1))
 
-        ToolStripStatusLabel5.Text = "Creating " + tafile
+        ToolStripStatusLabel5.Text = "Creating " + tarfile
         Me.Refresh()
 
         ShowWait()
@@ -73,15 +73,15 @@ Partial Public Class Frmmain
         ' current directory, so the cd sent above must come first. Every ' in the name becomes
         ' '\'' so the shell still sees one quoted word. For example, it's.tar.gz becomes
         ' 'it'\''s.tar.gz'.
-        tarfile = "tar -czf " + BA + "/UFS_Images/'" + tafile.Replace("'", "'\''") + "' ."
+        tarcmd = "tar -czf " + BA + "/UFS_Images/'" + tarfile.Replace("'", "'\''") + "' ."
 
-        SendCMD(tarfile)
-        Val = WachU(tarfile)
+        SendCMD(tarcmd)
+        reply = WachU(tarcmd)
 
         SendCMD("sync")
-        Val = WachU("sync")
+        reply = WachU("sync")
 
-        ToolStripStatusLabel5.Text = "Copy " + tafile + " to " + localfile
+        ToolStripStatusLabel5.Text = "Copy " + tarfile + " to " + localfile
         Me.Refresh()
 
         ' This is a fixed 5 s pause between the sync and the FTP download. The UI thread is
@@ -90,7 +90,7 @@ Partial Public Class Frmmain
 
         ' The remote path here is not shell-quoted, unlike in the tar command, because it goes
         ' into an FTP URL rather than a shell line.
-        Call Download_image(BA + "/UFS_Images/" + tafile, localfile)
+        Call Download_image(BA + "/UFS_Images/" + tarfile, localfile)
 
         FrmWait.Close()
         ToolStripStatusLabel5.Text = ""

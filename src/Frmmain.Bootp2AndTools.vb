@@ -14,7 +14,7 @@ Partial Public Class Frmmain
 
     Private Sub SaveBootp2confToDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveBootp2confToDiskToolStripMenuItem.Click
         If LstImages.SelectedIndex = -1 Then Exit Sub
-        Dim checker As String = LstImages.Items(LstImages.SelectedIndex)
+        Dim img As String = LstImages.Items(LstImages.SelectedIndex)
         Dim src As String
         ' BA_dir is kept as is only for flash on a ufs922 without E2flash; in every other case its
         ' backslashes are removed before it goes into the FTP path.
@@ -23,14 +23,14 @@ Partial Public Class Frmmain
         Else
             src = BA_dir.Replace("\", "")
         End If
-        Dim ftp As String = src & "/ba/" & checker & "/bootp2.conf"
+        Dim remotefile As String = src & "/ba/" & img & "/bootp2.conf"
         ' The "Flash" entry reads the root-level bootp2.conf instead of a folder under ba.
-        If checker = "Flash" Then
-            ftp = "/bootp2.conf"
+        If img = "Flash" Then
+            remotefile = "/bootp2.conf"
         End If
 
-        If (FrmBootp.File_exists(ftp) = False) Then
-            MsgBox(ftp & " does not exist", MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
+        If (FrmBootp.File_exists(remotefile) = False) Then
+            MsgBox(remotefile & " does not exist", MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
             Exit Sub
         End If
         SaveFileDialog2.Filter = "All files (*.*)|*.*"
@@ -44,8 +44,8 @@ Partial Public Class Frmmain
         ToolStripStatusLabel5.Text = "Save bootp2.conf file..."
         Refresh()
 
-        Dim ftpBs As String = "ftp://" & TxtIp.Text & ":21/%2F" & ftp
-        Dim request As FtpWebRequest = DirectCast(WebRequest.Create(ftpBs), FtpWebRequest)
+        Dim url As String = "ftp://" & TxtIp.Text & ":21/%2F" & remotefile
+        Dim request As FtpWebRequest = DirectCast(WebRequest.Create(url), FtpWebRequest)
         Dim ftpuser As String = "root"
         Dim ftppass As String = "kathrein"
         If TxtFuser.Text <> "" Then ftpuser = TxtFuser.Text
@@ -88,7 +88,7 @@ Partial Public Class Frmmain
 
     Private Sub LoadBootp2confToDiskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadBootp2confToDiskToolStripMenuItem.Click
         If LstImages.SelectedIndex = -1 Then Exit Sub
-        Dim checker As String = LstImages.Items(LstImages.SelectedIndex)
+        Dim img As String = LstImages.Items(LstImages.SelectedIndex)
 
         OpenFileDialog2.Filter = "All files (*.*)|*.*"
         OpenFileDialog2.FilterIndex = 1
@@ -103,8 +103,8 @@ Partial Public Class Frmmain
         ' Enigma2 is stopped only when B_bootimagselected is set; otherwise the file is uploaded
         ' with nothing stopped.
         If B_bootimagselected Then
-            Dim ReplyFBStop As MsgBoxResult = MsgBox("You are about to copy the bootp2.conf file from " & OpenFileDialog2.FileName & " to " & checker & "." & vbCrLf & "This will stop the Enigma2." & vbCrLf & vbCrLf & "Do you want to continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
-            If ReplyFBStop = MsgBoxResult.No Then
+            Dim answer As MsgBoxResult = MsgBox("You are about to copy the bootp2.conf file from " & OpenFileDialog2.FileName & " to " & img & "." & vbCrLf & "This will stop the Enigma2." & vbCrLf & vbCrLf & "Do you want to continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
+            If answer = MsgBoxResult.No Then
                 Exit Sub
             End If
             ToolStripStatusLabel5.Text = "Stopping Enigma2 ..."
@@ -127,13 +127,13 @@ Partial Public Class Frmmain
         Else
             src = BA_dir.Replace("\", "")
         End If
-        Dim ftp As String = ""
-        ftp = src & "/ba/" & checker & "/bootp2.conf"
+        Dim remotefile As String = ""
+        remotefile = src & "/ba/" & img & "/bootp2.conf"
         ' As in Save, the "Flash" entry is the root-level bootp2.conf.
-        If checker = "Flash" Then ftp = "/bootp2.conf"
+        If img = "Flash" Then remotefile = "/bootp2.conf"
 
-        Dim ftpBs As String = "ftp://" & TxtIp.Text & ":21/%2F" & ftp
-        Dim request As FtpWebRequest = DirectCast(WebRequest.Create(ftpBs), FtpWebRequest)
+        Dim url As String = "ftp://" & TxtIp.Text & ":21/%2F" & remotefile
+        Dim request As FtpWebRequest = DirectCast(WebRequest.Create(url), FtpWebRequest)
         Dim ftpuser As String = "root"
         Dim ftppass As String = "kathrein"
         If TxtFuser.Text <> "" Then ftpuser = TxtFuser.Text
@@ -168,15 +168,15 @@ Partial Public Class Frmmain
         Refresh()
 
         If B_bootimagselected Then
-            Dim ReplyFBStop As MsgBoxResult = MsgBox("Done copy bootp2.conf file, you must reboot." & vbCrLf & vbCrLf & "Do you want to reboot now?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
-            If ReplyFBStop = MsgBoxResult.Yes Then
+            Dim answer As MsgBoxResult = MsgBox("Done copy bootp2.conf file, you must reboot." & vbCrLf & vbCrLf & "Do you want to reboot now?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
+            If answer = MsgBoxResult.Yes Then
                 SendCMD("reboot")
                 ' Waits one second after sending reboot before the connection is closed.
                 Threading.Thread.Sleep(1000)
                 Disconnect()
             End If
         Else
-            MsgBox("bootp2.conf file loaded to:" & vbCrLf & vbCrLf & ftp, MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
+            MsgBox("bootp2.conf file loaded to:" & vbCrLf & vbCrLf & remotefile, MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
         End If
     End Sub
 
@@ -259,10 +259,10 @@ Partial Public Class Frmmain
 
         Dim recv As String
         Dim SendM As String
-        Dim checker As String = LstImages.Items(LstImages.SelectedIndex)
+        Dim img As String = LstImages.Items(LstImages.SelectedIndex)
 
         B_CancelName = False
-        ImageName.TextImage.Text = checker
+        ImageName.TextImage.Text = img
         ImageName.ShowDialog()
         If B_CancelName = True Then
             GoTo errout
@@ -282,12 +282,12 @@ Partial Public Class Frmmain
         recv = WachU(SendM)
 
         '                   Copy BA directory
-        If checker = "Flash" Then
+        If img = "Flash" Then
             ' Flash has no folder under ba, so the whole root filesystem is copied into the new
             ' folder.
             SendM = "cp -r /* " & ShellQuote(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/")
         Else
-            SendM = "cp -r " & ShellQuote(BA_dir & "/ba/" & checker) & "/* " & ShellQuote(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/")
+            SendM = "cp -r " & ShellQuote(BA_dir & "/ba/" & img) & "/* " & ShellQuote(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text) & "/")
         End If
 
         SendCMD(SendM)
@@ -299,7 +299,7 @@ Partial Public Class Frmmain
         Cursor.Current = Cursors.Default
         ToolStripStatusLabel5.Text = ""
 
-        MsgBox("Image " & checker & " copy to " & Trim(ImageName.TextImage.Text) & " done.", MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
+        MsgBox("Image " & img & " copy to " & Trim(ImageName.TextImage.Text) & " done.", MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
 
         LstImages.Refresh()
 

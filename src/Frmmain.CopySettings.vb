@@ -5,14 +5,14 @@ Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 
     Public Function CopySettings(ByVal S_image As String) As Boolean
-        Dim s As String
+        Dim S_source_var As String
         Dim S_data As String
-        Dim S_path As String
+        Dim S_target_var As String
         Dim S_path2 As String = ""
         CopySettings = False
         S_path2 = varSettings(BA_dir & "/ba/" & Trim(ImageName.TextImage.Text))
-        S_path = "/var"
-        s = "/var"
+        S_target_var = "/var"
+        S_source_var = "/var"
         Dim S_from As String = ""
         S_from = varSettings("")
 
@@ -33,10 +33,10 @@ Partial Public Class Frmmain
             S_data = WachU("cp " & ShellQuote(S_image) & S_from & "/lamedb .")
             SendCMD("cp " & ShellQuote(S_image) & S_from & "/satellites.xml .")
             S_data = WachU("cp " & ShellQuote(S_image) & S_from & "/satellites.xml .")
-            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/tuxbox")
-            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/tuxbox")
-            SendCMD("cp " & ShellQuote(S_image) & s & "/etc/tuxbox/satellites.xml .")
-            S_data = WachU("cp " & ShellQuote(S_image) & s & "/etc/tuxbox/satellites.xml .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_target_var & "/etc/tuxbox")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_target_var & "/etc/tuxbox")
+            SendCMD("cp " & ShellQuote(S_image) & S_source_var & "/etc/tuxbox/satellites.xml .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_source_var & "/etc/tuxbox/satellites.xml .")
         End If
         If B_timeout = True Then Return (True)
 
@@ -74,17 +74,17 @@ Partial Public Class Frmmain
                 SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/local/share/enigma2")
                 S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/local/share/enigma2")
             End If
-            SendCMD("cp -r " & ShellQuote(S_image) & s & "/usr/local/share/enigma2/picon .")
-            S_data = WachU("cp -r " & ShellQuote(S_image) & s & "/usr/local/share/enigma2/picon .")
+            SendCMD("cp -r " & ShellQuote(S_image) & S_source_var & "/usr/local/share/enigma2/picon .")
+            S_data = WachU("cp -r " & ShellQuote(S_image) & S_source_var & "/usr/local/share/enigma2/picon .")
         End If
         If B_timeout = True Then Return (True)
         If ChkAmount.Checked And (B_Flash = False Or B_E2flash = True) Then
             ToolStripStatusLabel5.Text = "Copy amount.ini ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/usr/automount")
-            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/usr/automount")
-            SendCMD("cp " & ShellQuote(S_image) & s & "/usr/automount/amount.ini .")
-            S_data = WachU("cp " & ShellQuote(S_image) & s & "/usr/automount/amount.ini .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_target_var & "/usr/automount")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_target_var & "/usr/automount")
+            SendCMD("cp " & ShellQuote(S_image) & S_source_var & "/usr/automount/amount.ini .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_source_var & "/usr/automount/amount.ini .")
 
             ToolStripStatusLabel5.Text = "Copy auto.misc ..."
             Refresh()
@@ -95,10 +95,10 @@ Partial Public Class Frmmain
 
             ToolStripStatusLabel5.Text = "Copy auto.misc ..."
             Refresh()
-            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/automount")
-            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_path & "/etc/automount")
-            SendCMD("cp " & ShellQuote(S_image) & s & "/etc/automount/automounts.xml .")
-            S_data = WachU("cp " & ShellQuote(S_image) & s & "/etc/automount/automounts.xml .")
+            SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_target_var & "/etc/automount")
+            S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & S_target_var & "/etc/automount")
+            SendCMD("cp " & ShellQuote(S_image) & S_source_var & "/etc/automount/automounts.xml .")
+            S_data = WachU("cp " & ShellQuote(S_image) & S_source_var & "/etc/automount/automounts.xml .")
         End If
         If B_timeout = True Then Return (True)
 
@@ -180,10 +180,10 @@ Partial Public Class Frmmain
                 SendCMD("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/lib/enigma2/python/Plugins/Extensions")
                 S_data = WachU("cd " & BA_dir & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/usr/lib/enigma2/python/Plugins/Extensions")
             End If
-            For Each cia As String In FrmPlugin.LstPlugin.CheckedItems
-                ToolStripStatusLabel5.Text = "Copy Plugin " & cia & " ..."
+            For Each plugin As String In FrmPlugin.LstPlugin.CheckedItems
+                ToolStripStatusLabel5.Text = "Copy Plugin " & plugin & " ..."
                 Refresh()
-                Dim S_cmd As String = "cp -r " & ShellQuote(S_image) & s & "/usr/lib/enigma2/python/Plugins/Extensions/" & ShellQuote(cia) & " ."
+                Dim S_cmd As String = "cp -r " & ShellQuote(S_image) & S_source_var & "/usr/lib/enigma2/python/Plugins/Extensions/" & ShellQuote(plugin) & " ."
                 SendCMD(S_cmd)
                 S_data = WachU(S_cmd)
             Next
@@ -212,7 +212,7 @@ Partial Public Class Frmmain
     Public Sub SelPlugin()
         Dim S_data As String
         Dim I_i As Integer
-        Dim cupplugins() As String
+        Dim plugins() As String
         B_AbortPlugin = True
         ToolStripStatusLabel5.Text = "Select Plugins ..."
         Refresh()
@@ -227,16 +227,16 @@ Partial Public Class Frmmain
         S_data = S_data.Replace(vbTab, " ")
         S_data = S_data.Replace(vbLf, " ")
 
-        cupplugins = S_data.Split(Chr(32))
-        If cupplugins(0).StartsWith("ls:") Then Exit Sub
-        For I_i = 0 To cupplugins.Length - 1
-            If cupplugins(I_i) <> "" Then
-                If cupplugins(I_i).StartsWith(Chr(27) & "[1;34") Then
-                    Dim II_i As Integer = 1
-                    If cupplugins(I_i).StartsWith(Chr(27)) Then II_i = InStr(cupplugins(I_i), "m") + 1
-                    cupplugins(I_i) = Mid(cupplugins(I_i), II_i)
-                    If Not cupplugins(I_i).StartsWith("_") Then
-                        FrmPlugin.LstPlugin.Items.Add(cupplugins(I_i))
+        plugins = S_data.Split(Chr(32))
+        If plugins(0).StartsWith("ls:") Then Exit Sub
+        For I_i = 0 To plugins.Length - 1
+            If plugins(I_i) <> "" Then
+                If plugins(I_i).StartsWith(Chr(27) & "[1;34") Then
+                    Dim I_start As Integer = 1
+                    If plugins(I_i).StartsWith(Chr(27)) Then I_start = InStr(plugins(I_i), "m") + 1
+                    plugins(I_i) = Mid(plugins(I_i), I_start)
+                    If Not plugins(I_i).StartsWith("_") Then
+                        FrmPlugin.LstPlugin.Items.Add(plugins(I_i))
                     End If
                 End If
             End If

@@ -174,13 +174,13 @@ Partial Public Class Frmmain
         ' DrawItem can fire with Index -1, for example on an empty list. Indexing Items with it
         ' would throw.
         If e.Index = -1 Then Exit Sub
-        Dim entityText As Brush
+        Dim textBrush As Brush
         e.DrawBackground()
-        entityText = Brushes.Black
+        textBrush = Brushes.Black
         If e.Index = I_boot Then
-            entityText = Brushes.Blue
+            textBrush = Brushes.Blue
         End If
-        e.Graphics.DrawString(LstImages.Items(e.Index).ToString, e.Font, entityText, New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+        e.Graphics.DrawString(LstImages.Items(e.Index).ToString, e.Font, textBrush, New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
         e.DrawFocusRectangle()
     End Sub
     Private Sub LstImages_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LstImages.MouseDown
@@ -381,14 +381,14 @@ Partial Public Class Frmmain
     ''' Returns True if any list entry equals name. An empty list gives False.
     ''' </summary>
     Function Check_Name(ByVal name As String) As Boolean
-        Dim T As Boolean = False
-        Dim O As Object
-        For Each O In LstImages.Items
-            If O = name Then
-                T = True
+        Dim found As Boolean = False
+        Dim item As Object
+        For Each item In LstImages.Items
+            If item = name Then
+                found = True
             End If
         Next
-        Return T
+        Return found
     End Function
 
     Private Sub RenameImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RenameImageToolStripMenuItem.Click

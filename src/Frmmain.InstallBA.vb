@@ -98,11 +98,11 @@ Partial Public Class Frmmain
                 ' "ba.tar.gz". With no separator InStrRev returns 0, t1 is 1 and the whole name is
                 ' kept.
                 Dim t1 As Integer = InStrRev(BA_Imagename, Path.DirectorySeparatorChar) + 1
-                Dim tmp2 As String = Mid(BA_Imagename, t1, Len(BA_Imagename) - t1 + 1)
+                Dim filename As String = Mid(BA_Imagename, t1, Len(BA_Imagename) - t1 + 1)
 
                 Cursor.Current = Cursors.WaitCursor
 
-                ToolStripStatusLabel5.Text = "Copy " & tmp2 & " to " & flashdir & "/"
+                ToolStripStatusLabel5.Text = "Copy " & filename & " to " & flashdir & "/"
                 Me.Refresh()
                 Dim objWriter As New System.IO.StreamWriter(Application.StartupPath & "\logs\mpi.log", True)
                 objWriter.WriteLine(ToolStripStatusLabel5.Text)
@@ -113,7 +113,7 @@ Partial Public Class Frmmain
                 Cursor.Current = Cursors.WaitCursor
 
                 'Update start
-                Dim URI As String = "ftp://" & TxtIp.Text & ":21/%2F" & flashdir & "/" & tmp2
+                Dim URI As String = "ftp://" & TxtIp.Text & ":21/%2F" & flashdir & "/" & filename
 
                 Dim ftp As System.Net.FtpWebRequest = _
                DirectCast(System.Net.FtpWebRequest.Create(URI), System.Net.FtpWebRequest)
@@ -145,7 +145,7 @@ Partial Public Class Frmmain
                 ' 5000, 5000.
                 Dim totalread As Long = Math.Min(2048, fin)
 
-                Dim fourkb As Integer = 2048
+                Dim chunksize As Integer = 2048
                 'to store the amount of bytes read each time
                 Dim readbytes As Integer
 
@@ -154,12 +154,12 @@ Partial Public Class Frmmain
                 Dim ftpStream As IO.Stream = ftp.GetRequestStream
 
                 'this loop will continue until we have reached the end of the file
-                readbytes = fs.Read(buffer, 0, fourkb)
+                readbytes = fs.Read(buffer, 0, chunksize)
 
                 Dim percent As Integer
                 Do Until readbytes = 0
                     ftpStream.Write(buffer, 0, readbytes)
-                    readbytes = fs.Read(buffer, 0, fourkb)
+                    readbytes = fs.Read(buffer, 0, chunksize)
                     System.Windows.Forms.Application.DoEvents()
                     totalread += readbytes
                     ' Percent of fin sent so far, e.g. 4096 of 5000 gives 4096 / 50 = 82.
@@ -167,7 +167,7 @@ Partial Public Class Frmmain
                     If (percent > 0) Then
                         ProgressBar1.Value = percent
                     End If
-                    ToolStripStatusLabel5.Text = "Copy " & tmp2 & " to " & flashdir & "/UFS_Images/  " & Str(totalread) & "/" & Str(fin) & "  " & Str(percent) & "%"
+                    ToolStripStatusLabel5.Text = "Copy " & filename & " to " & flashdir & "/UFS_Images/  " & Str(totalread) & "/" & Str(fin) & "  " & Str(percent) & "%"
                 Loop
 
                 fs.Close()
@@ -184,20 +184,20 @@ Partial Public Class Frmmain
 
                 'untar
 
-                ToolStripStatusLabel5.Text = "Please wait, extracting " & tmp2
+                ToolStripStatusLabel5.Text = "Please wait, extracting " & filename
 
                 ' tar extracts into the current directory and rm names the file without a path, so
                 ' this cd must come first.
                 SendCMD("cd " & BA_dir)
                 S = WachU("cd " & BA_dir)
 
-                SendCMD("tar xzf " & ShellQuote(tmp2))
-                S = WachU("tar xzf " & ShellQuote(tmp2))
-                ToolStripStatusLabel5.Text = "Finished extracting, removing " & tmp2
+                SendCMD("tar xzf " & ShellQuote(filename))
+                S = WachU("tar xzf " & ShellQuote(filename))
+                ToolStripStatusLabel5.Text = "Finished extracting, removing " & filename
 
                 'remove
-                SendCMD("rm " & ShellQuote(tmp2))
-                S = WachU("rm " & ShellQuote(tmp2))
+                SendCMD("rm " & ShellQuote(filename))
+                S = WachU("rm " & ShellQuote(filename))
 
                 ' And binds tighter than Or: this is (no E2 flash and not TF7700) or (E2 flash on
                 ' UFS910).
@@ -325,9 +325,9 @@ Partial Public Class Frmmain
                         ' The wait form closes before the question and is shown again only once a
                         ' baboot file is chosen.
                         FrmWait.Close()
-                        Dim ai As MsgBoxResult = MsgBox("Do you want to install the BA boot menu?", _
+                        Dim answer As MsgBoxResult = MsgBox("Do you want to install the BA boot menu?", _
                                                         MsgBoxStyle.Information Or MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
-                        If ai = MsgBoxResult.Yes Then
+                        If answer = MsgBoxResult.Yes Then
                             OpenFileDialog1.Filter = "tar.gz files (*.tar.gz)|*.tar.gz|All files (*.*)|*.*"
                             OpenFileDialog1.FilterIndex = 1
                             OpenFileDialog1.Title = "Install BA boot menu (select baboot-file)"
@@ -339,11 +339,11 @@ Partial Public Class Frmmain
 
                                 BA_Imagename = OpenFileDialog1.FileName
                                 t1 = InStrRev(BA_Imagename, Path.DirectorySeparatorChar) + 1
-                                tmp2 = Mid(BA_Imagename, t1, Len(BA_Imagename) - t1 + 1)
+                                filename = Mid(BA_Imagename, t1, Len(BA_Imagename) - t1 + 1)
 
                                 Cursor.Current = Cursors.WaitCursor
 
-                                ToolStripStatusLabel5.Text = "Copy " & tmp2 & " to " & flashdir & "/"
+                                ToolStripStatusLabel5.Text = "Copy " & filename & " to " & flashdir & "/"
                                 Me.Refresh()
 
                                 ProgressBar1.Value = 0
@@ -351,7 +351,7 @@ Partial Public Class Frmmain
                                 Cursor.Current = Cursors.WaitCursor
 
                                 'Update start
-                                URI = "ftp://" & TxtIp.Text & ":21/%2F" & flashdir & "/" & tmp2
+                                URI = "ftp://" & TxtIp.Text & ":21/%2F" & flashdir & "/" & filename
 
                                 ftp = _
                                 DirectCast(System.Net.FtpWebRequest.Create(URI), System.Net.FtpWebRequest)
@@ -371,18 +371,18 @@ Partial Public Class Frmmain
 
                                 totalread = Math.Min(2048, fin)
 
-                                fourkb = 2048
+                                chunksize = 2048
 
                                 'the stream that will read and save the content of the file that
                                 '   will be uploaded
                                 ftpStream = ftp.GetRequestStream
 
                                 'this loop will continue until we have reached the end of the file
-                                readbytes = fs.Read(buffer, 0, fourkb)
+                                readbytes = fs.Read(buffer, 0, chunksize)
 
                                 Do Until readbytes = 0
                                     ftpStream.Write(buffer, 0, readbytes)
-                                    readbytes = fs.Read(buffer, 0, fourkb)
+                                    readbytes = fs.Read(buffer, 0, chunksize)
                                     System.Windows.Forms.Application.DoEvents()
 
                                     totalread += readbytes
@@ -390,7 +390,7 @@ Partial Public Class Frmmain
                                     If (percent > 0) Then
                                         ProgressBar1.Value = percent
                                     End If
-                                    ToolStripStatusLabel5.Text = "Copy " & tmp2 & " to " & flashdir & "/UFS_Images/  " & Str(totalread) & "/" & Str(fin) & "  " & Str(percent) & "%"
+                                    ToolStripStatusLabel5.Text = "Copy " & filename & " to " & flashdir & "/UFS_Images/  " & Str(totalread) & "/" & Str(fin) & "  " & Str(percent) & "%"
                                 Loop
 
                                 fs.Close()
@@ -400,18 +400,18 @@ Partial Public Class Frmmain
                                 ProgressBar1.Visible = False
                                 'untar
 
-                                ToolStripStatusLabel5.Text = "Please wait, extracting " & tmp2
+                                ToolStripStatusLabel5.Text = "Please wait, extracting " & filename
 
                                 SendCMD("cd " & BA_dir)
                                 S = WachU("cd " & BA_dir)
 
-                                SendCMD("tar xzf " & ShellQuote(tmp2))
-                                S = WachU("tar xzf " & ShellQuote(tmp2))
-                                ToolStripStatusLabel5.Text = "Finished extracting, removing " & tmp2
+                                SendCMD("tar xzf " & ShellQuote(filename))
+                                S = WachU("tar xzf " & ShellQuote(filename))
+                                ToolStripStatusLabel5.Text = "Finished extracting, removing " & filename
 
                                 'remove
-                                SendCMD("rm " & ShellQuote(tmp2))
-                                S = WachU("rm " & ShellQuote(tmp2))
+                                SendCMD("rm " & ShellQuote(filename))
+                                S = WachU("rm " & ShellQuote(filename))
 
                                 'install baboot
                                 SendCMD("cd /tmp/baboot")
@@ -435,9 +435,9 @@ Partial Public Class Frmmain
                     If Check2bl_active() = True Then
                         'ok
                     Else
-                        Dim O As MsgBoxResult = MsgBox("Second bootloader is not active!" & vbCrLf & "Do you want to set it active?", _
+                        Dim answer As MsgBoxResult = MsgBox("Second bootloader is not active!" & vbCrLf & "Do you want to set it active?", _
                                                         MsgBoxStyle.Information Or MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
-                        If O = MsgBoxResult.Yes Then
+                        If answer = MsgBoxResult.Yes Then
                             ShowWait()
                             FrmWait.Refresh()
                             Set2blON()
@@ -513,12 +513,12 @@ SyncAndReport:
                         MsgBox("Install Error" & vbCrLf & vbCrLf & S, MsgBoxStyle.Critical, "UFS9xx MultiPart Installer")
                     Else
                         ' Shows the archive name without its ".tar.gz" suffix.
-                        heraustext = tmp2.Replace(".tar.gz", "")
+                        heraustext = filename.Replace(".tar.gz", "")
 
                         MsgBox(heraustext & " Installed", MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
                     End If
                 Else
-                    heraustext = tmp2.Replace(".tar.gz", "")
+                    heraustext = filename.Replace(".tar.gz", "")
 
                     MsgBox(heraustext & " Installed", MsgBoxStyle.Information, "UFS9xx MultiPart Installer")
                 End If

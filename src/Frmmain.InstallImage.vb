@@ -11,7 +11,7 @@ Partial Public Class Frmmain
         Buttons(False)
 
         If Checkfree() Then
-            GoTo fo
+            GoTo Finish
         End If
 
         Cursor.Current = Cursors.WaitCursor
@@ -24,7 +24,7 @@ Partial Public Class Frmmain
         B_CancelName = False
         ImageName.TextImage.Text = images
         ImageName.ShowDialog()
-        If B_CancelName Then GoTo fo
+        If B_CancelName Then GoTo Finish
 
         B_AbortPlugin = False
         If ChkPlugins.Checked = True And (Not (B_Flash) Or B_E2flash = True) Then SelPlugin()
@@ -87,10 +87,10 @@ Partial Public Class Frmmain
             FrmWait.Close()
             MsgBox("Image " & Trim(ImageName.TextImage.Text) & " installed Failed" & vbNewLine & buffer,
                 MsgBoxStyle.Exclamation, "UFS9xx MultiPart Installer")
-            GoTo fo
+            GoTo Finish
         End If
 
-        If B_timeout Then GoTo fo
+        If B_timeout Then GoTo Finish
         ' And binds tighter than Or, so this is B_E2flash Or (B_tf7700 And label = "Flash"). An
         ' empty flash path goes to CopySettings.
         If B_E2flash = True Or B_tf7700 = True And ToolStripStatusLabel3.Text = "Flash" Then
@@ -101,9 +101,9 @@ Partial Public Class Frmmain
 
         ' A True result aborts the install.
         If (CopySettings(flash)) Then
-            GoTo fo
+            GoTo Finish
         End If
-        If B_timeout Then GoTo fo
+        If B_timeout Then GoTo Finish
         SendCMD("sync")
         buffer = WachU("sync")
         Refresh_ImageList()
@@ -112,10 +112,10 @@ Partial Public Class Frmmain
         If B_1p = True Or B_multipart = True Then
             ToolStripStatusLabel5.Text = ""
             Refresh()
-            Dim xe As MsgBoxResult = MsgBox(
+            Dim answer As MsgBoxResult = MsgBox(
                                     "Do you want to set " & Trim(ImageName.TextImage.Text) & " as boot image?",
                                     MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
-            If xe = MsgBoxResult.Yes Then SetasBootimage(Trim(ImageName.TextImage.Text))
+            If answer = MsgBoxResult.Yes Then SetasBootimage(Trim(ImageName.TextImage.Text))
         End If
         MsgBox("Image " & Trim(ImageName.TextImage.Text) & " installed", MsgBoxStyle.Information,
             "UFS9xx MultiPart Installer")
@@ -124,7 +124,7 @@ Partial Public Class Frmmain
         
 ' Every early exit jumps here so the single-part flag is cleared and the buttons disabled above
 ' are enabled again.
-fo:
+Finish:
         B_1p = False
         Buttons(True)
     End Sub

@@ -37,8 +37,8 @@ Partial Public Class Frmmain
             GoTo SkinsDone
 
         End If
-        Dim ar As String
-        ar = ""
+        Dim S_target_var As String
+        S_target_var = ""
         SendCMD("ls " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/local/share/enigma2/settings | wc -l")
         s2 = WachU("ls " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/var/usr/local/share/enigma2/settings | wc -l")
         ' When the target image has both the /var settings file and .usbimage, it uses the /var
@@ -47,11 +47,11 @@ Partial Public Class Frmmain
             SendCMD("ls " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/etc/.usbimage | wc -l")
             s2 = WachU("ls " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) & "/etc/.usbimage | wc -l")
             If s2 = vbLf + "1" Or s2 = "1" Then
-                ar = "/var"
+                S_target_var = "/var"
             End If
         End If
-        Dim var As String
-        var = ""
+        Dim S_source_var As String
+        S_source_var = ""
         ' The same test is run on the box's own paths and sets the source prefix for the copy.
         SendCMD("ls /var/usr/local/share/enigma2/settings | wc -l")
         s2 = WachU("ls /var/usr/local/share/enigma2/settings | wc -l")
@@ -59,7 +59,7 @@ Partial Public Class Frmmain
             SendCMD("ls /etc/.usbimage | wc -l")
             s2 = WachU("ls /etc/.usbimage | wc -l")
             If s2 = vbLf + "1" Or s2 = "1" Then
-                var = "/var"
+                S_source_var = "/var"
             End If
         End If
         For i5 = 0 To (Ausgabe.Length - 1)
@@ -78,10 +78,10 @@ Partial Public Class Frmmain
                     If s2.Contains("skin.xml") Then
                         LstSkin.Items.Add(Ausgabe(i5))
                         ' The cd comes first because the copy below targets ".".
-                        SendCMD("cd " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) + ar + "/usr/local/share/enigma2")
-                        s2 = WachU("cd " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) + ar + "/usr/local/share/enigma2")
-                        SendCMD("cp -r " & ShellQuote(image) & var & "/usr/local/share/enigma2/" & ShellQuote(Ausgabe(i5)) & " .")
-                        s2 = WachU("cp -r " & ShellQuote(image) & var & "/usr/local/share/enigma2/" & ShellQuote(Ausgabe(i5)) & " .")
+                        SendCMD("cd " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) + S_target_var + "/usr/local/share/enigma2")
+                        s2 = WachU("cd " & ShellQuote(BA_dir) & "/ba/" & ShellQuote(Trim(ImageName.TextImage.Text)) + S_target_var + "/usr/local/share/enigma2")
+                        SendCMD("cp -r " & ShellQuote(image) & S_source_var & "/usr/local/share/enigma2/" & ShellQuote(Ausgabe(i5)) & " .")
+                        s2 = WachU("cp -r " & ShellQuote(image) & S_source_var & "/usr/local/share/enigma2/" & ShellQuote(Ausgabe(i5)) & " .")
                     End If
                 End If
             End If
