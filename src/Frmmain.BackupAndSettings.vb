@@ -14,7 +14,7 @@ Partial Public Class Frmmain
         Dim tarfile As String
         Dim reply As String
         Dim i1 As Integer
-        Dim t0 As String
+        Dim img As String
         Dim t1 As Date
         Dim res As MsgBoxResult
 
@@ -30,12 +30,12 @@ Partial Public Class Frmmain
             Exit Sub
         End If
 
-        t0 = LstImages.Items(LstImages.SelectedIndex)
+        img = LstImages.Items(LstImages.SelectedIndex)
 
         SaveFileDialog1.Filter = "tar.gz files (*.tar.gz)|*.tar.gz|All files (*.*)|*.*"
         SaveFileDialog1.FilterIndex = 1
         SaveFileDialog1.Title = "Save Backup"
-        SaveFileDialog1.FileName = t0 & ".tar.gz"
+        SaveFileDialog1.FileName = img & ".tar.gz"
 
         ' When the dialog is cancelled, Init runs as well as the button reset, the same as at the
         ' end of a finished backup.
@@ -54,9 +54,9 @@ Partial Public Class Frmmain
         localfile = SaveFileDialog1.FileName
         ' The tar command below archives ".", so the shell must be inside the image directory
         ' before it runs.
-        SendCMD("cd " + BA_dir + "/ba/" + ShellQuote(t0))
+        SendCMD("cd " + BA_dir + "/ba/" + ShellQuote(img))
 
-        reply = WachU("cd " + BA_dir + "/ba/" + ShellQuote(t0))
+        reply = WachU("cd " + BA_dir + "/ba/" + ShellQuote(img))
 
         ' This takes the text after the last path separator as the remote archive name. For
         ' "C:\b\img.tar.gz", InStrRev gives 5, i1 is 6, and Mid takes 15 - 6 + 1 = 10 chars,
@@ -200,18 +200,18 @@ Partial Public Class Frmmain
         Dim dia2 As String
         Dim dia As String
         Dim dia1 As String
-        Dim t0 As String
+        Dim img As String
         Dim res As String
         Dim res1 As MsgBoxResult
         ' This expects an image to be selected in LstImages.
         If LstImages.SelectedIndex = -1 Then Exit Sub
-        t0 = LstImages.Items(LstImages.SelectedIndex)
+        img = LstImages.Items(LstImages.SelectedIndex)
         ' The stop is needed only when the running image, or the E2 flash image, is the target.
         ' rcS is killed before enigma2. Signal 9 cannot be caught, so neither process runs its own
         ' shutdown code.
         If B_bootimagselected = True Or B_E2flash = True Then
 
-            res1 = MsgBox("You are about to copy the settings file from " + t0 + " to the current image." + vbCrLf + "This will stop the Enigma2." + vbCrLf + vbCrLf + "Do you want to continue?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
+            res1 = MsgBox("You are about to copy the settings file from " + img + " to the current image." + vbCrLf + "This will stop the Enigma2." + vbCrLf + vbCrLf + "Do you want to continue?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
             If res1 = vbNo Then
                 Exit Sub
             End If
@@ -233,9 +233,9 @@ Partial Public Class Frmmain
 
         dia = dia1 + "/settings"
 
-        dia2 = varSettings(BA_dir + "/ba/" + t0)
+        dia2 = varSettings(BA_dir + "/ba/" + img)
 
-        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + dia2 + "/settings*"
+        dia1 = BA_dir + "/ba/" + ShellQuote(img) + dia2 + "/settings*"
         SendCMD("cp " + dia1 + " " + dia)
         res = WachU("cp " + dia1 + " " + dia)
 
@@ -265,11 +265,11 @@ Partial Public Class Frmmain
     End Sub
 
     Private Sub SaveSettingsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SaveSettingsToolStripMenuItem.Click
-        Dim t0 As String
+        Dim img As String
 
         ' This expects an image to be selected in LstImages.
         If LstImages.SelectedIndex = -1 Then Exit Sub
-        t0 = LstImages.Items(LstImages.SelectedIndex)
+        img = LstImages.Items(LstImages.SelectedIndex)
 
         SaveFileDialog2.Filter = "All files (*.*)|*.*"
         SaveFileDialog2.FilterIndex = 1
@@ -290,10 +290,10 @@ Partial Public Class Frmmain
             BA_dir1 = BA_dir1.Replace("\", "")
         End If
 
-        remotefile = BA_dir1 + "/ba/" + t0 + "/usr/local/share/enigma2/settings"
+        remotefile = BA_dir1 + "/ba/" + img + "/usr/local/share/enigma2/settings"
 
         ' The "Flash" entry always reads the fixed enigma2 path and ignores BA_dir1.
-        If t0 = "Flash" Then
+        If img = "Flash" Then
 
             remotefile = "/usr/local/share/enigma2/settings"
 
@@ -348,14 +348,14 @@ Partial Public Class Frmmain
     End Sub
 
     Private Sub LoadSettingsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles LoadSettingsToolStripMenuItem.Click
-        Dim t0 As String
+        Dim img As String
         Dim userName As String
         Dim passWord As String
         Dim res2 As String
         Dim res1 As MsgBoxResult
         ' This expects an image to be selected in LstImages.
         If LstImages.SelectedIndex = -1 Then Exit Sub
-        t0 = LstImages.Items(LstImages.SelectedIndex)
+        img = LstImages.Items(LstImages.SelectedIndex)
 
         OpenFileDialog2.Filter = "All files (*.*)|*.*"
         OpenFileDialog2.FilterIndex = 1
@@ -366,7 +366,7 @@ Partial Public Class Frmmain
 
         ' Only the booted image needs enigma2 stopped before its settings file is overwritten.
         If B_bootimagselected = True Then
-            res1 = MsgBox("You are about to copy the settings file from " + OpenFileDialog2.FileName + " to " + t0 + "." + vbCrLf + "This will stop the Enigma2." + vbCrLf + vbCrLf + "Do you want to continue?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
+            res1 = MsgBox("You are about to copy the settings file from " + OpenFileDialog2.FileName + " to " + img + "." + vbCrLf + "This will stop the Enigma2." + vbCrLf + vbCrLf + "Do you want to continue?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
             If res1 = vbNo Then
                 Exit Sub
             End If
@@ -402,15 +402,15 @@ Partial Public Class Frmmain
         remotefile = ""
         t1 = ""
 
-        If t0 <> "Flash" Then
-            dia1 = varSettings(BA_dir + "/ba/" + t0)
-            t1 = var(BA_dir + "/ba/" + t0)
+        If img <> "Flash" Then
+            dia1 = varSettings(BA_dir + "/ba/" + img)
+            t1 = var(BA_dir + "/ba/" + img)
             ' A settings directory under /usr/local/share/ is replaced by the fixed enigma2 path
             ' behind the var() prefix. Any other directory gets "/settings" appended to it.
             If dia1.StartsWith("/usr/local/share/") = True Then
-                remotefile = BA_dir1 + "/ba/" + t0 + t1 + "/usr/local/share/enigma2/settings"
+                remotefile = BA_dir1 + "/ba/" + img + t1 + "/usr/local/share/enigma2/settings"
             Else
-                remotefile = BA_dir1 + "/ba/" + t0 + dia1 + "/settings"
+                remotefile = BA_dir1 + "/ba/" + img + dia1 + "/settings"
             End If
         Else
             t1 = var("")
@@ -474,7 +474,7 @@ Partial Public Class Frmmain
     End Sub
 
     Private Sub CopyChannelsToCurrentImageToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CopyChannelsToCurrentImageToolStripMenuItem.Click
-        Dim t0 As String
+        Dim img As String
         Dim res As String
         Dim res1 As MsgBoxResult
         Dim dir As String
@@ -483,9 +483,9 @@ Partial Public Class Frmmain
         Dim dia2 As String
         ' This expects an image to be selected in LstImages.
         If LstImages.SelectedIndex = -1 Then Exit Sub
-        t0 = LstImages.Items(LstImages.SelectedIndex)
+        img = LstImages.Items(LstImages.SelectedIndex)
         If B_bootimagselected = True Or B_E2flash = True Then
-            res1 = MsgBox("You are about to copy the channels from " + t0 + " to the current image." + vbCrLf + "This will stop the Enigma2." + vbCrLf + vbCrLf + "Do you want to continue?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
+            res1 = MsgBox("You are about to copy the channels from " + img + " to the current image." + vbCrLf + "This will stop the Enigma2." + vbCrLf + vbCrLf + "Do you want to continue?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "UFS9xx MultiPart Installer")
             If res1 = vbNo Then
                 Exit Sub
             End If
@@ -517,11 +517,11 @@ Partial Public Class Frmmain
         dia0 = varSettings("")
 
         dir = dia0
-        dia2 = varSettings(BA_dir + "/ba/" + t0)
+        dia2 = varSettings(BA_dir + "/ba/" + img)
 
         ' The bouquets* pattern is expanded by the box's shell. Each matching file lands in the
         ' settings directory under its own name.
-        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + dia2 + "/bouquets*"
+        dia1 = BA_dir + "/ba/" + ShellQuote(img) + dia2 + "/bouquets*"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -532,7 +532,7 @@ Partial Public Class Frmmain
         ' lamedb, userbouquet* and satellites.xml are taken from the fixed
         ' /usr/local/share/enigma2 path of the source image, not from its varSettings result.
         dir = dia0 + "/lamedb"
-        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/usr/local/share/enigma2/lamedb"
+        dia1 = BA_dir + "/ba/" + ShellQuote(img) + "/usr/local/share/enigma2/lamedb"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -541,7 +541,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = dia0
-        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/usr/local/share/enigma2/userbouquet*"
+        dia1 = BA_dir + "/ba/" + ShellQuote(img) + "/usr/local/share/enigma2/userbouquet*"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -550,7 +550,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = dia0 + "/satellites.xml"
-        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/usr/local/share/enigma2/satellites.xml"
+        dia1 = BA_dir + "/ba/" + ShellQuote(img) + "/usr/local/share/enigma2/satellites.xml"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -559,7 +559,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = "/etc/tuxbox"
-        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/etc/tuxbox"
+        dia1 = BA_dir + "/ba/" + ShellQuote(img) + "/etc/tuxbox"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
@@ -568,7 +568,7 @@ Partial Public Class Frmmain
         Me.Refresh()
 
         dir = "/etc/tuxbox/satellites.xml"
-        dia1 = BA_dir + "/ba/" + ShellQuote(t0) + "/etc/tuxbox/satellites.xml"
+        dia1 = BA_dir + "/ba/" + ShellQuote(img) + "/etc/tuxbox/satellites.xml"
 
         SendCMD("cp " + dia1 + " " + dir)
         res = WachU("cp " + dia1 + " " + dir)
