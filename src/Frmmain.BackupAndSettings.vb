@@ -1,10 +1,3 @@
-Imports System
-Imports System.IO
-Imports System.Diagnostics
-Imports System.Threading
-Imports System.Net
-Imports System.io.Ports
-
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 

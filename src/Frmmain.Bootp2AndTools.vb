@@ -1,12 +1,5 @@
 Option Explicit On
 
-Imports System.IO
-Imports System
-Imports System.Data.SqlTypes
-Imports System.Net
-Imports System.Math
-Imports System.Net.Sockets
-
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 

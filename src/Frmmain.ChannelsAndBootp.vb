@@ -1,12 +1,3 @@
-Imports System.Xml
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.ComponentModel
-Imports System.Threading
-Imports Microsoft.VisualBasic.FileIO.FileSystem
-
-
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Diagnostics
-
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 

@@ -1,11 +1,3 @@
-Imports System
-Imports System.Diagnostics
-Imports Microsoft.Win32
-Imports System.Threading
-Imports System.Security.Permissions
-Imports System.Net.Sockets
-
-
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 
