@@ -32,6 +32,11 @@ Public Class ImageName
         End If
     End Sub
 
+    ' The dialog is shown again and again: each showing starts without the last OK.
+    Private Sub ImageName_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Visible Then DialogResult = System.Windows.Forms.DialogResult.None
+    End Sub
+
     Private Sub ImageName_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If DialogResult <> System.Windows.Forms.DialogResult.OK Then Frmmain.B_CancelName = True
     End Sub

@@ -50,6 +50,11 @@ Module T3_Images
         Raise("LstUFS_DragLeave", Window.LstUFS, EventArgs.Empty)
         Raise("LstImages_DragDrop", Window.LstImages, New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
         Check(Items(Window.LstImages).Contains("Dragged") And Directory.Exists(Root & BA & "Dragged"), "dragged install")
+        ' Confirmed once above, the name dialog closed without OK still cancels.
+        Window.LstUFS.SelectedItem = "E2-test.tar.gz"
+        Answer(New Action(Of Form)(Sub(f) f.Close()))
+        Window.InstallToolStripMenuItem.PerformClick()
+        Check(Not Directory.Exists(Root & BA & "E2-test"), "installed with the name dialog closed")
         For Each list As ListBox In {Window.LstImages, Window.LstUFS}
             Dim file As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {PC & "/Mine.tar.gz"}), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)
             Raise(list.Name & "_DragEnter", list, file)
